@@ -1,0 +1,15 @@
+using Xamarin.Forms;
+
+namespace Inventory
+{
+    /// <summary>
+    /// Carries no data. CacheDAO sends it under the name "CachesChangeMessage" after each change to
+    /// the cache table.
+    /// </summary>
+    public class CachesChangeMessage
+    {
+        public CachesChangeMessage()
+        {
+        }
+    }
+}
