@@ -18,6 +18,7 @@ namespace Inventory
 {
 	public partial class App : Application
 	{
+		public string readSentInventoryFile(string path) { return DependencyService.Get<IFileHelper>().ReadFromFile(path); }
 	}
 
 	public static class TaskExtensions
@@ -541,7 +542,7 @@ namespace Inventory
 				holderId = Guid.NewGuid().ToString("N");
 			}
 
-			Amazon.DynamoDBv2.DocumentModel.Table hashDataTable = Amazon.DynamoDBv2.DocumentModel.Table.LoadTable(client, "iw-sync-locks");
+			var hashDataTable = Amazon.DynamoDBv2.DocumentModel.Table.LoadTable(client, "iw-sync-locks");
 			var d = new Amazon.DynamoDBv2.DocumentModel.Document();
 			d[ColumnNames.HolderId] = holderId;
 			d[ColumnNames.ResourceId] = resourceId;
@@ -574,7 +575,7 @@ namespace Inventory
 
 		public static async Task ReleaseLockAsync(IAmazonDynamoDB client, DynamoDBLockToken token)
 		{
-			Amazon.DynamoDBv2.DocumentModel.Table hashDataTable = Amazon.DynamoDBv2.DocumentModel.Table.LoadTable(client, "iw-sync-locks");
+			var hashDataTable = Amazon.DynamoDBv2.DocumentModel.Table.LoadTable(client, "iw-sync-locks");
 			var d = new Amazon.DynamoDBv2.DocumentModel.Document();
 			d[ColumnNames.HolderId] = token.HolderId;
 			d[ColumnNames.ResourceId] = token.ResourceId;
@@ -609,7 +610,7 @@ namespace Inventory
 				if (expirationsDynamoDbClient == null)
 				{
 					expirationsDynamoDbClient = new Amazon.DynamoDBv2.AmazonDynamoDBClient(
-						ExpirationsCredentials, AWS_REGION);
+						ExpirationsCredentials, ServiceUrls.DynamoDBConfig(AWS_REGION));
 					var dynamoDbContext = new Amazon.DynamoDBv2.DataModel.DynamoDBContext(expirationsDynamoDbClient);
 				}
 				return expirationsDynamoDbClient;
@@ -678,7 +679,7 @@ namespace Inventory
 				if (syncDynamoDbClient == null)
 				{
 					syncDynamoDbClient = new Amazon.DynamoDBv2.AmazonDynamoDBClient(
-						SyncCredentials, AWS_REGION);
+						SyncCredentials, ServiceUrls.DynamoDBConfig(AWS_REGION));
 					var dynamoDbContext = new Amazon.DynamoDBv2.DataModel.DynamoDBContext(syncDynamoDbClient);
 				}
 				return syncDynamoDbClient;

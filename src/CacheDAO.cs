@@ -130,7 +130,7 @@ namespace Inventory
                 App.itemDAO.DeleteForCache(cacheId);
             } else
             {
-                App.itemDAO.MoveFromCache(cacheId);
+                App.itemDAO.MoveFromCache(cacheId, 0);
             }
             db.Delete<Cache>(cacheId);
             MessagingCenter.Send<CachesChangeMessage>(new CachesChangeMessage(),

@@ -8,6 +8,7 @@ namespace Inventory
     /// </summary>
     public class CachesChangeMessage
     {
+        public const string CACHES_CHANGE_MESSAGE = "CachesChangeMessage", channel = CACHES_CHANGE_MESSAGE;
         public CachesChangeMessage()
         {
         }

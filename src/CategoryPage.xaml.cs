@@ -126,7 +126,7 @@ namespace Inventory
                     // The item is created with an empty name, and the detail page opens with focus
                     // on the name.
                     Item created = App.itemDAO.Create("", itemGroupId);
-                    Navigation.PushAsync(new ItemDetailPage(created.Id, fFocusName:true));
+                    Navigation.PushAsync(new ItemDetailPage(created.Id, newItem:true));
                 }
             }
             else if (it.Text.Equals("Delete"))

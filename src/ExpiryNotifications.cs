@@ -22,6 +22,7 @@ namespace Inventory
     /// </summary>
     public class ExpiryNotificationsStatusMessage
     {
+        public const string EXPIRY_NOTIFICATIONS_STATUS_MESSAGE = "ExpiryNotificationsStatusMessage";
         public int Status;
         public string Message;
     }
@@ -37,6 +38,8 @@ namespace Inventory
 
         public const int STATE_OFF = 3;
         public const int STATE_OFF_NEEDS_PERMISSIONS = 4;
+        public const int STATUS_ON = STATE_ON, STATUS_ON_ERROR = STATE_ON_ERROR, STATUS_ON_NEED_INTERNET = STATE_ON_NEEDS_INTERNET,
+            STATUS_OFF = STATE_OFF, STATUS_OFF_NEED_PERMISSIONS = STATE_OFF_NEEDS_PERMISSIONS;
 
         /// <summary>
         /// Resolved on the first Configure call and reused afterward.
@@ -250,7 +253,7 @@ namespace Inventory
                 {
                     // Delete notifications for this device
                     // iw-notify-device_{deviceId};{yyyymmdd},{yyyymmdd},{yyyymmdd},...
-                    Table notificationsTable = Table.LoadTable(AWSUtils.ExpirationsDynamoDbClient, "iw-expirations");
+                    var notificationsTable = Table.LoadTable(AWSUtils.ExpirationsDynamoDbClient, "iw-expirations");
                     var response = await notificationsTable.DeleteItemAsync(topicName);
                     Preferences.Set("notifications-date-tags", "unset");
                 }

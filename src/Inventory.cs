@@ -13,6 +13,7 @@ namespace Inventory
     //
     public class InventoryChangeMessage
     {
+        public const string INVENTORY_CHANGE_MESSAGE = "InventoryChangeMessage", channel = INVENTORY_CHANGE_MESSAGE;
         /// <summary>
         /// False means an item change. Group writers set it to true.
         /// </summary>
@@ -22,8 +23,8 @@ namespace Inventory
     {
         public string filepath;
     }
-    public class InventoryImportedMessage {}
-    public class InventoryExportedMessage {}
+    public class InventoryImportedMessage { public const string INVENTORY_IMPORTED_MESSAGE = "InventoryImportedMessage", channel = INVENTORY_IMPORTED_MESSAGE; }
+    public class InventoryExportedMessage { public const string channel = "InventoryExportedMessage"; }
     //
     // The Inventory structure, which comprises of all item groups, caches, and custom units
     //

@@ -477,36 +477,6 @@ namespace Inventory
             setToolbarEnabled(true);
         }
 
-        private async void OnOkExportClicked(object sender, EventArgs e)
-        {
-            string fileName = null;
-
-            // For sharing, the file path is rebuilt from FileSystem.CacheDirectory and fileName.
-            // So App.csvExportFilePath and App.jsonExportFilePath must point to these same names
-            // in that directory, or the share sheet gets a different file.
-            switch (exportFormatChoice)
-            {
-                case CSV_EXPORT:
-                    {
-                        fileName = "Inventory.csv";
-                        File.WriteAllText(App.csvExportFilePath, inventoryCsv());
-                        break;
-                    }
-                case JSON_EXPORT:
-                    {
-                        fileName = "Inventory.json";
-                        File.WriteAllText(App.jsonExportFilePath, inventoryJson());
-                        break;
-                    }
-            }
-
-            if (exportDestinationChoice == SHARE_EXPORT)
-            {
-                string exportFilePath = Path.Combine(FileSystem.CacheDirectory, fileName);
-                await Share.RequestAsync(new ShareFileRequest { Title = fileName, File = new ShareFile(exportFilePath) });
-            }
-        }
-
         private async void OnImportAsync(object sender, EventArgs eventArgs)
         {
             menuPopup.IsVisible = false;

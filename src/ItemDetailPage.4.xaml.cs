@@ -22,7 +22,7 @@ namespace Inventory
             public List<EdamamHint> hints;
         }
 
-        private async void purchaseUnlimited()
+        private async void purchaseUnlimited(object sender, EventArgs e)
         {
             purchasePopup.IsVisible = false;
 

@@ -397,7 +397,7 @@ namespace Inventory
 		string lookupBarcodeUPCDatabaseCom(string code)
 		{
 			string name = null;
-			XmlRpcRequest xmlRPCRequest = new XmlRpcRequest ("https://www.upcdatabase.com/xmlrpc", null, 5000);
+			XmlRpcRequest xmlRPCRequest = new XmlRpcRequest (ServiceUrls.Upc, null, 5000);
 			xmlRPCRequest.MethodName = "lookup";
 			var entryInfo = new System.Collections.Hashtable {
 				{"rpc_key", "YOUR_UPCDATABASE_RPC_KEY"},
@@ -445,7 +445,7 @@ namespace Inventory
 			try {
 				var handler = new HttpClientHandler ();
 				var client = new HttpClient (handler);
-				Uri uri = new Uri("https://api.edamam.com/api/food-database/v2/parser?upc=" +  code + "&app_id=YOUR_EDAMAM_APP_ID&app_key=YOUR_EDAMAM_APP_KEY");
+				Uri uri = new Uri(ServiceUrls.Food + "/api/food-database/v2/parser?upc=" +  code + "&app_id=YOUR_EDAMAM_APP_ID&app_key=YOUR_EDAMAM_APP_KEY");
 				HttpResponseMessage response = await client.GetAsync (uri);
 
 				// A non-success HTTP status counts as not-found. Only an exception gives
@@ -473,7 +473,7 @@ namespace Inventory
 
 			string name = null;
 			try {
-				Table barcodesTable = Table.LoadTable (AWSUtils.ExpirationsDynamoDbClient, "iw-barcodes");
+				var barcodesTable = Table.LoadTable (AWSUtils.ExpirationsDynamoDbClient, "iw-barcodes");
 				QueryOperationConfig config = new QueryOperationConfig ();
 				config.Select = SelectValues.SpecificAttributes;
 				// Only the Name attribute is fetched, and the first matching item wins.
@@ -500,7 +500,7 @@ namespace Inventory
 				document ["Code"] = code;
 				document ["Name"] = name;
 				document ["Language"] = language;
-				Table barcodesTable = Table.LoadTable(AWSUtils.ExpirationsDynamoDbClient, "iw-barcodes");
+				var barcodesTable = Table.LoadTable(AWSUtils.ExpirationsDynamoDbClient, "iw-barcodes");
 				// PutItem replaces any existing item with the same key. Failures are only logged,
 				// because the local item already holds the name.
 				await barcodesTable.PutItemAsync (document);

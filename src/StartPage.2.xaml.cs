@@ -855,7 +855,6 @@ namespace Inventory
                     Device.BeginInvokeOnMainThread(() =>
                     {
                         purchasePopup.IsVisible = false;
-                        ((MainPage)Parent).setTitle();
                         enableToolbarItems();
                     });
                     CrossStoreReview.Current.RequestReview();  // iOS Only. Android handled in a wrapper class.

@@ -27,14 +27,7 @@ namespace Inventory
         public static int WOLFY_CANCEL = 1;
         public static int WOLFY_HIDE = 2;
 
-        class NewsObject
-        {
-            public int datetime;
-            public string tip;
-            public NewsObject() { }
-        }
-
-        private async void buyUnlimitedClicked()
+        private async void buyUnlimitedClicked(object sender, EventArgs e)
         {
             purchasePopup.IsVisible = false;
             if (DeviceInfo.Platform == DevicePlatform.iOS)
@@ -118,7 +111,7 @@ namespace Inventory
             }
         }
 
-        public static async Task<int> CheckItemPurchase(string productId, bool purchaseMode)
+        public static async Task<int> CheckItemPurchase(string productId, bool purchaseMode = false)
         {
             int result = 4;
             InAppBillingPurchase purchaseObject = null;
@@ -272,6 +265,7 @@ namespace Inventory
 
     public class SyncStatusMessage
     {
+        public const string SYNC_STATUS_MESSAGE = "SyncStatusMessage";
         public int Status;
         public string Message;
         public DateTime LastSync;

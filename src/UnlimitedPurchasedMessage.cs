@@ -7,6 +7,7 @@ namespace Inventory
     /// </summary>
     public class UnlimitedPurchasedMessage
     {
+        public const string UNLIMITED_PURCHASED_MESSAGE = "UnlimitedPurchasedMessage", channel = UNLIMITED_PURCHASED_MESSAGE;
         public UnlimitedPurchasedMessage()
         {
         }
