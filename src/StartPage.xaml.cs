@@ -323,7 +323,7 @@ namespace Inventory
                 refreshForNewsLayout.IsVisible = false;
 
                 webViewModel = new WebViewModel();
-                webViewModel.Url = "https://www.app-news-site.example/app-news/";
+                webViewModel.Url = ServiceUrls.News + "/app-news/";
                 BindingContext = webViewModel;
                 // setupNewsSection runs again on every refresh tap. This flag keeps the Navigating
                 // handler attached once, so a link is not handed to the launcher several times.
@@ -404,7 +404,7 @@ namespace Inventory
                 try
                 {
                     HttpClient httpClient = new HttpClient(new HttpClientHandler());
-                    Uri uri = new Uri("https://www.app-news-site.example/app-news.json");
+                    Uri uri = new Uri(ServiceUrls.News + "/app-news.json");
                     HttpResponseMessage responseMessage;
                     responseMessage = await httpClient.GetAsync(uri).ConfigureAwait(false);
                     if (responseMessage.IsSuccessStatusCode)
