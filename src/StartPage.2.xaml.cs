@@ -834,7 +834,7 @@ namespace Inventory
                     return;
                 }
             
-                var purchase = await billing.PurchaseAsync(@"rangedrover_30year", ItemType.Product);
+                var purchase = await billing.PurchaseAsync(UNLIMITED_PRODUCT_ID, ItemType.InAppPurchase);
 
                 //possibility that a null came through.
                 if (purchase == null)

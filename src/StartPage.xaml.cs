@@ -13,7 +13,6 @@ using Plugin.StoreReview;
 
 namespace Inventory
 {
-    [XamlFilePath("Source Code/StartPage.xaml")]
     public partial class StartPage : ContentPage
     {
         private bool dataDirty;
