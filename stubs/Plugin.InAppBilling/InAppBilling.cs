@@ -8,8 +8,7 @@ using System.Threading.Tasks;
 
 namespace Plugin.InAppBilling
 {
-    // Product is the form the app calls at one purchase site.
-    public enum ItemType { InAppPurchase, Product }
+    public enum ItemType { InAppPurchase }
 
     // Unknown comes first so that a purchase nobody filled in is never Purchased.
     public enum PurchaseState { Unknown, Purchased, PaymentPending }
