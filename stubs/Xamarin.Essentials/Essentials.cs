@@ -83,6 +83,12 @@ namespace Xamarin.Essentials
         public static void Set(string key, DateTime value) => SetString(key, value.ToBinary().ToString());
     }
 
+    /// <summary>What the reference assembly throws; every member here is implemented, so none throws it.</summary>
+    public class NotImplementedInReferenceAssemblyException : NotImplementedException
+    {
+        public NotImplementedInReferenceAssemblyException() : base("This functionality is not implemented in the portable version of this assembly.") { }
+    }
+
     public static class MainThread
     {
         public static bool IsMainThread => !Xamarin.Forms.Device.IsInvokeRequired;
