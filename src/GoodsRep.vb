@@ -1,0 +1,5 @@
+Namespace Inventory
+Public Class GoodsRep
+
+End Class
+End Namespace

@@ -1,0 +1,5 @@
+Namespace Inventory
+Public Class Statistics
+
+End Class
+End Namespace

@@ -1,0 +1,5 @@
+Namespace Inventory
+Public Class Supact
+
+End Class
+End Namespace

@@ -1,0 +1,5 @@
+Namespace Inventory
+Public Class badsandrep
+
+End Class
+End Namespace

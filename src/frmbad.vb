@@ -1,0 +1,5 @@
+Namespace Inventory
+Public Class frmbad
+
+End Class
+End Namespace

@@ -1,0 +1,5 @@
+Namespace Inventory
+Public Class frmchild_inventory
+
+End Class
+End Namespace

@@ -1,0 +1,5 @@
+Namespace Inventory
+Public Class frmcustomers
+
+End Class
+End Namespace

@@ -1,0 +1,5 @@
+Namespace Inventory
+Public Class frmgoods
+
+End Class
+End Namespace

@@ -1,0 +1,5 @@
+Namespace Inventory
+Public Class frmincoming
+
+End Class
+End Namespace

@@ -1,0 +1,5 @@
+Namespace Inventory
+Public Class frminventory
+
+End Class
+End Namespace

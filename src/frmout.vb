@@ -1,0 +1,5 @@
+Namespace Inventory
+Public Class frmout
+
+End Class
+End Namespace

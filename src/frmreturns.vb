@@ -1,0 +1,5 @@
+Namespace Inventory
+Public Class frmreturns
+
+End Class
+End Namespace

@@ -1,0 +1,5 @@
+Namespace Inventory
+Public Class frmsupp
+
+End Class
+End Namespace

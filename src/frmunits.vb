@@ -1,0 +1,5 @@
+Namespace Inventory
+Public Class frmunits
+
+End Class
+End Namespace

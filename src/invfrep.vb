@@ -1,0 +1,5 @@
+Namespace Inventory
+Public Class invfrep
+
+End Class
+End Namespace

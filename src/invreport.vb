@@ -1,0 +1,5 @@
+Namespace Inventory
+Public Class invreport
+
+End Class
+End Namespace

@@ -1,0 +1,5 @@
+Namespace Inventory
+Public Class outsandrep
+
+End Class
+End Namespace

@@ -1,0 +1,5 @@
+Namespace Inventory
+Public Class recactiv
+
+End Class
+End Namespace

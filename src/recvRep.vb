@@ -1,0 +1,5 @@
+Namespace Inventory
+Public Class recvRep
+
+End Class
+End Namespace

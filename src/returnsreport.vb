@@ -1,0 +1,5 @@
+Namespace Inventory
+Public Class returnsreport
+
+End Class
+End Namespace

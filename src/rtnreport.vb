@@ -1,0 +1,5 @@
+Namespace Inventory
+Public Class rtnreport
+
+End Class
+End Namespace

@@ -1,0 +1,5 @@
+Namespace Inventory
+Public Class suppRep
+
+End Class
+End Namespace
