@@ -88,7 +88,7 @@ namespace FormsHost
                     text = LabelText(label);
                     if (string.IsNullOrWhiteSpace(text) && !tappable) return;
                     if (tappable) Line(sb, Add(items, e, "label", names, text, true), label.IsEnabled);
-                    else if (!inTapArea) sb.Append("  \"").Append(text).Append("\"\n");
+                    else if (!inTapArea) sb.Append("  \"").Append(text.Replace("\n", "\n   ")).Append("\"\n");
                     return;
                 case Button button:
                     Line(sb, Add(items, e, "button", names, button.Text, true), button.IsEnabled);
@@ -146,14 +146,30 @@ namespace FormsHost
             }
             if (tappable)
             {
-                Line(sb, Add(items, e, "tap-area", names, TextOf(e, " | "), true), ((VisualElement)e).IsEnabled);
+                text = TextOf(e, " | ");
+                if (text.Length == 0 && e.Parent is Grid) text = string.Join(" | ", Covered(e).Select(c => TextOf(c, " | ")).Where(t => t.Length > 0));
+                Line(sb, Add(items, e, "tap-area", names, text, true), ((VisualElement)e).IsEnabled);
                 inTapArea = true;
             }
             IEnumerable<Element> children = ((IElementController)e).LogicalChildren;
+            var covered = new HashSet<Element>();
             if (e is Grid)
+            {
                 children = children.OrderBy(c => c is BindableObject b ? Grid.GetRow(b) : 0).ThenBy(c => c is BindableObject b ? Grid.GetColumn(b) : 0);
+                foreach (var c in children.Where(c => Gestures(c).Any() && TextOf(c, "").Length == 0)) covered.UnionWith(Covered(c));
+            }
             foreach (var child in children.ToList())
-                Walk(child, page, sb, items, names, inTapArea);
+                Walk(child, page, sb, items, names, inTapArea || covered.Contains(child));
+        }
+
+        /// <summary>An empty tappable view laid over grid cells (later children lie on top): the plain views it covers.</summary>
+        static IEnumerable<Element> Covered(Element overlay)
+        {
+            var grid = (Grid)overlay.Parent;
+            int row = Grid.GetRow(overlay), col = Grid.GetColumn(overlay), rows = Grid.GetRowSpan(overlay), cols = Grid.GetColumnSpan(overlay);
+            var siblings = grid.Children.ToList();
+            return siblings.Take(siblings.IndexOf((View)overlay)).Where(c => !Gestures(c).Any() && (c is Label || c is Image || c is Layout)
+                && Grid.GetRow(c) >= row && Grid.GetRow(c) < row + rows && Grid.GetColumn(c) >= col && Grid.GetColumn(c) < col + cols);
         }
 
         static void RenderList(ListView list, Page page, StringBuilder sb, List<ScreenItem> items, Dictionary<object, string> names)
