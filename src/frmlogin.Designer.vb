@@ -22,6 +22,7 @@ Partial Class frmlogin
     Private Sub InitializeComponent()
         Me.Label1 = New System.Windows.Forms.Label
         Me.Label2 = New System.Windows.Forms.Label
+        Me.Label3 = New System.Windows.Forms.Label
         Me.TextBox1 = New System.Windows.Forms.TextBox
         Me.TextBox2 = New System.Windows.Forms.TextBox
         Me.Button1 = New System.Windows.Forms.Button
@@ -41,6 +42,14 @@ Partial Class frmlogin
         Me.Label2.Location = New System.Drawing.Point(220, 60)
         Me.Label2.Name = "Label2"
         Me.Label2.Text = "كلمة المرور"
+        '
+        'Label3
+        '
+        Me.Label3.ForeColor = System.Drawing.Color.Red
+        Me.Label3.Location = New System.Drawing.Point(20, 134)
+        Me.Label3.Name = "Label3"
+        Me.Label3.Size = New System.Drawing.Size(280, 16)
+        Me.Label3.TextAlign = System.Drawing.ContentAlignment.MiddleRight
         '
         'TextBox1
         '
@@ -81,9 +90,10 @@ Partial Class frmlogin
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.CancelButton = Me.Button2
-        Me.ClientSize = New System.Drawing.Size(320, 140)
+        Me.ClientSize = New System.Drawing.Size(320, 160)
         Me.Controls.Add(Me.Label1)
         Me.Controls.Add(Me.Label2)
+        Me.Controls.Add(Me.Label3)
         Me.Controls.Add(Me.TextBox1)
         Me.Controls.Add(Me.TextBox2)
         Me.Controls.Add(Me.Button1)
@@ -102,6 +112,7 @@ Partial Class frmlogin
     End Sub
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
     Friend WithEvents TextBox2 As System.Windows.Forms.TextBox
     Friend WithEvents Button1 As System.Windows.Forms.Button

@@ -9,7 +9,7 @@ Public Class frmlogin
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         If TextBox1.Text = "" Or TextBox2.Text = "" Then
-            MessageBox.Show("الرجاء ملئ اسم المستخدم و كلمة السر", "ملئ الحقول", MessageBoxButtons.OK, MessageBoxIcon.Hand)
+            Label3.Text = "الرجاء ملئ اسم المستخدم و كلمة السر"
             Exit Sub
         End If
         Try
@@ -35,7 +35,7 @@ Public Class frmlogin
             Else
                 conn.Close()
                 warning(" محاولة فتح البرنامج بأسم  " & TextBox1.Text, msgtype.warning_, "", False, 8, "فورم التسجيل")
-                MessageBox.Show("اسم المستخدم او كلمة السر غير صحيحة", "تسجيل الدخول", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Label3.Text = "اسم المستخدم او كلمة السر غير صحيحة"
                 TextBox2.Text = ""
             End If
         Catch ex As OleDbException
