@@ -62,6 +62,8 @@ namespace FormsHost
             Current?.Dispose();
             Current = this;
             typeof(MessagingCenter).GetMethod("ClearSubscribers", BindingFlags.Static | BindingFlags.NonPublic)?.Invoke(null, null);
+            // Forms keeps its animation clock; a new run starts a new one on its own UI thread.
+            typeof(Ticker).GetField("s_ticker", BindingFlags.Static | BindingFlags.NonPublic)?.SetValue(null, null);
             Device.PlatformServices = new PlatformServices(dataDir);
             Device.Info = new HostDeviceInfo();
             DependencyService.Register<ISystemResourcesProvider, SystemResourcesProvider>();
@@ -327,6 +329,7 @@ namespace FormsHost
                 case "cancel": return "no dialog is open";
             }
             if (words.Count < 2) return "what? (help lists the commands)";
+            PageText.Render(App, items);
             var target = Find(words[1], cmd == "row" || cmd == "swipe" ? typeof(ListView) : null, cmd != "tap");
             if (target == null) return "no such element: " + words[1];
             switch (cmd)
