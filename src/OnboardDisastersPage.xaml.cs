@@ -66,6 +66,8 @@ namespace Inventory
 			tornadoButton.Source = sourceForChoice ("tornado");
 			zombieButton.Source = sourceForChoice ("zombie");
 			firearmsButton.Source = sourceForChoice ("firearms");
+			if (!(bool)choices["shelter-in-place"])
+				nextLabel.Text = "Portable kits  ";
 
 		} // end OnboardDisastersPage()
 

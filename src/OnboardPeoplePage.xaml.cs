@@ -347,7 +347,7 @@ namespace Inventory
                 IFileHelper fileHelper = DependencyService.Get<IFileHelper>();
                 fileHelper.CopyDatabaseFromBundle("ItemsReference.db3");
                 fileHelper.CopyDatabaseFromBundle("PackItems.db3");
-                Preferences.Set("db-version", 28);
+                Preferences.Set("db-version", App.LATEST_DB_VERSION);
 
 
                 int numAdults = (int) choices["adults"];

@@ -153,7 +153,7 @@ namespace Inventory
                 fileHelper.CopyDatabaseFromBundle("ItemsReference.db3");
 
                 // bootstrap User DB version
-                int db_user_version = 28;
+                int db_user_version = App.LATEST_DB_VERSION;
                 Preferences.Set("db-version", db_user_version);
             });
 

@@ -301,13 +301,13 @@ namespace Inventory
             {
                 await Task.Delay(1).ConfigureAwait(false);
                 // The bundled reference database is copied only when the stored version is below
-                // 28. The version is written after the copy, so a copy that throws is attempted
+                // LATEST_DB_VERSION. The version is written after the copy, so a copy that throws is attempted
                 // again on the next start.
-                if(Preferences.Get("db-version", 0) < 28)
+                if(Preferences.Get("db-version", 0) < App.LATEST_DB_VERSION)
                 {
-                    Debug.WriteLine("StartPage.checkDBVersions(): Updating to DB version " + 28.ToString());
+                    Debug.WriteLine("StartPage.checkDBVersions(): Updating to DB version " + App.LATEST_DB_VERSION.ToString());
                     DependencyService.Get<IFileHelper>().CopyDatabaseFromBundle("ItemsReference.db3");
-                    Preferences.Set("db-version", 28);
+                    Preferences.Set("db-version", App.LATEST_DB_VERSION);
                 }
             });
         }

@@ -60,10 +60,11 @@ namespace Inventory.Desktop
             return new App();
         }
 
-        /// <summary>A phone's "open with": the app is handed the file.</summary>
+        /// <summary>A phone's "open with": Home asks to import the file; before Home exists, the welcome page imports it.</summary>
         public static void Open(string path)
         {
-            MessagingCenter.Send(new InventoryImportMessage { filepath = Path.GetFullPath(path) }, "InventoryImportMessage");
+            if (App.Current.MainPage is MainTabbedPage) App.startPage.loadDataFromSentFile(Path.GetFullPath(path));
+            else MessagingCenter.Send(new InventoryImportMessage { filepath = Path.GetFullPath(path) }, "InventoryImportMessage");
         }
     }
 }
