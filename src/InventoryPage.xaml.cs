@@ -413,6 +413,7 @@ namespace Inventory
         private void OnShareAsync(object sender, EventArgs eventArgs)
         {
             exportDestinationChoice = SHARE_EXPORT;
+            exportLabel.Text = "Share inventory as:";
 
             menuPopup.IsVisible = false;
             exportPopup.IsVisible = true;
