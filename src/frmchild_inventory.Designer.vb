@@ -20,57 +20,147 @@ Partial Class frmchild_inventory
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
+        Me.Panel1 = New System.Windows.Forms.Panel
+        Me.btnclose = New System.Windows.Forms.Button
+        Me.btnsize = New System.Windows.Forms.Button
+        Me.DataGridView1 = New System.Windows.Forms.DataGridView
+        Me.TextBox1 = New System.Windows.Forms.TextBox
+        Me.Label1 = New System.Windows.Forms.Label
         Me.Button1 = New System.Windows.Forms.Button
         Me.Button2 = New System.Windows.Forms.Button
         Me.Button5 = New System.Windows.Forms.Button
+        Me.Panel1.SuspendLayout()
+        CType(Me.DataGridView1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
+        '
+        'Panel1
+        '
+        Me.Panel1.BackColor = System.Drawing.Color.Black
+        Me.Panel1.BackgroundImage = My.Resources.Resources.title
+        Me.Panel1.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
+        Me.Panel1.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.Panel1.Controls.Add(Me.btnclose)
+        Me.Panel1.Dock = System.Windows.Forms.DockStyle.Top
+        Me.Panel1.Location = New System.Drawing.Point(0, 0)
+        Me.Panel1.Name = "Panel1"
+        Me.Panel1.Size = New System.Drawing.Size(620, 25)
+        Me.Panel1.TabIndex = 0
+        '
+        'btnclose
+        '
+        Me.btnclose.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.btnclose.BackgroundImage = My.Resources.Resources.title
+        Me.btnclose.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
+        Me.btnclose.Cursor = System.Windows.Forms.Cursors.Hand
+        Me.btnclose.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.btnclose.ForeColor = System.Drawing.Color.Coral
+        Me.btnclose.Location = New System.Drawing.Point(584, 1)
+        Me.btnclose.Name = "btnclose"
+        Me.btnclose.Size = New System.Drawing.Size(30, 20)
+        Me.btnclose.TabIndex = 0
+        Me.btnclose.Text = "X"
+        Me.btnclose.UseVisualStyleBackColor = True
+        '
+        'Label1
+        '
+        Me.Label1.Location = New System.Drawing.Point(470, 38)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(130, 16)
+        Me.Label1.Text = "اسم المجموعة"
+        '
+        'TextBox1
+        '
+        Me.TextBox1.MaxLength = 50
+        Me.TextBox1.Location = New System.Drawing.Point(320, 35)
+        Me.TextBox1.Name = "TextBox1"
+        Me.TextBox1.Size = New System.Drawing.Size(145, 20)
+        Me.TextBox1.TabIndex = 1
+        '
+        'DataGridView1
+        '
+        Me.DataGridView1.AllowUserToAddRows = False
+        Me.DataGridView1.AllowUserToDeleteRows = False
+        Me.DataGridView1.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.DataGridView1.BackgroundColor = System.Drawing.Color.White
+        Me.DataGridView1.Location = New System.Drawing.Point(10, 69)
+        Me.DataGridView1.MultiSelect = False
+        Me.DataGridView1.Name = "DataGridView1"
+        Me.DataGridView1.ReadOnly = True
+        Me.DataGridView1.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
+        Me.DataGridView1.Size = New System.Drawing.Size(600, 220)
+        Me.DataGridView1.TabIndex = 2
         '
         'Button1
         '
         Me.Button1.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.Button1.Location = New System.Drawing.Point(390, 310)
+        Me.Button1.Location = New System.Drawing.Point(510, 297)
         Me.Button1.Name = "Button1"
         Me.Button1.Size = New System.Drawing.Size(90, 28)
-        Me.Button1.TabIndex = 0
+        Me.Button1.TabIndex = 3
         Me.Button1.Text = "اضافة"
         Me.Button1.UseVisualStyleBackColor = True
         '
         'Button2
         '
         Me.Button2.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.Button2.Location = New System.Drawing.Point(290, 310)
+        Me.Button2.Location = New System.Drawing.Point(410, 297)
         Me.Button2.Name = "Button2"
         Me.Button2.Size = New System.Drawing.Size(90, 28)
-        Me.Button2.TabIndex = 1
+        Me.Button2.TabIndex = 4
         Me.Button2.Text = "تعديل"
         Me.Button2.UseVisualStyleBackColor = True
         '
         'Button5
         '
         Me.Button5.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.Button5.Location = New System.Drawing.Point(190, 310)
+        Me.Button5.Location = New System.Drawing.Point(310, 297)
         Me.Button5.Name = "Button5"
         Me.Button5.Size = New System.Drawing.Size(90, 28)
-        Me.Button5.TabIndex = 2
+        Me.Button5.TabIndex = 5
         Me.Button5.Text = "حذف"
         Me.Button5.UseVisualStyleBackColor = True
+        '
+        'btnsize
+        '
+        Me.btnsize.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.btnsize.BackgroundImage = My.Resources.Resources.title
+        Me.btnsize.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
+        Me.btnsize.Cursor = System.Windows.Forms.Cursors.SizeNWSE
+        Me.btnsize.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.btnsize.Location = New System.Drawing.Point(600, 315)
+        Me.btnsize.Name = "btnsize"
+        Me.btnsize.Size = New System.Drawing.Size(19, 21)
+        Me.btnsize.TabIndex = 6
+        Me.btnsize.UseVisualStyleBackColor = True
         '
         'frmchild_inventory
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(500, 350)
+        Me.ClientSize = New System.Drawing.Size(620, 337)
+        Me.Controls.Add(Me.Panel1)
+        Me.Controls.Add(Me.btnsize)
+        Me.Controls.Add(Me.DataGridView1)
+        Me.Controls.Add(Me.TextBox1)
+        Me.Controls.Add(Me.Label1)
         Me.Controls.Add(Me.Button1)
         Me.Controls.Add(Me.Button2)
         Me.Controls.Add(Me.Button5)
-        Me.ControlBox = False
-        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.Name = "frmchild_inventory"
         Me.ShowInTaskbar = False
         Me.Text = "نافذة المجموعات"
+        Me.Panel1.ResumeLayout(False)
+        CType(Me.DataGridView1, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
 
     End Sub
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents btnclose As System.Windows.Forms.Button
+    Friend WithEvents btnsize As System.Windows.Forms.Button
+    Friend WithEvents DataGridView1 As System.Windows.Forms.DataGridView
+    Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents Button1 As System.Windows.Forms.Button
     Friend WithEvents Button2 As System.Windows.Forms.Button
     Friend WithEvents Button5 As System.Windows.Forms.Button

@@ -39,6 +39,8 @@ insert into err values (5, 'تعديل مستخدم');
 insert into err values (6, 'حذف');
 insert into err values (7, 'خطأ فى الاتصال بقاعدة البيانات');
 insert into err values (8, 'محاولة دخول فاشلة');
+insert into err values (9, 'اضافة');
+insert into err values (10, 'تعديل');
 
 insert into Users values ('admin', 'admin', 'مدير', '01/01/2026',
   'MediumBlue$Black$Black$Black$Black$Black$Black$Black$Black$Black$Black$Black$Black$Black$Black$Black$Black$Black$Black$Black$Black$Black$Black$Black$',
