@@ -215,8 +215,15 @@ namespace FormsHost
 
         string Name(Element e) => items.FirstOrDefault(i => i.Element == e)?.Name ?? e.StyleId ?? e.GetType().Name;
 
-        static void SetFocus(VisualElement v, bool focused) =>
+        VisualElement focusedView;
+
+        /// <summary>Focus as a device moves it: one view at a time has it.</summary>
+        void SetFocus(VisualElement v, bool focused)
+        {
+            if (focused && focusedView != null && focusedView != v) SetFocus(focusedView, false);
+            focusedView = focused ? v : focusedView == v ? null : focusedView;
             ((IElementController)v).SetValueFromRenderer(VisualElement.IsFocusedPropertyKey, focused);
+        }
 
         // ---- the screen -----------------------------------------------------------------------
 

@@ -57,7 +57,10 @@ namespace FormsHost
                     sb.Append("tabs: ").Append(string.Join("  ", tabs.Children.Select((c, i) =>
                         (c == tabs.CurrentPage ? "*" : "") + (i + 1) + " " + c.Title))).Append('\n');
                 if (page is NavigationPage nav && nav.StackDepth > 1)
-                    sb.Append("(back: ").Append(nav.Navigation.NavigationStack[nav.StackDepth - 2].Title).Append(")\n");
+                {
+                    var previous = nav.Navigation.NavigationStack[nav.StackDepth - 2];
+                    sb.Append("(back: ").Append(string.IsNullOrEmpty(previous.Title) ? previous.GetType().Name : previous.Title).Append(")\n");
+                }
             }
             foreach (var page in chain) Name(page, names, page);
             var toolbar = chain.AsEnumerable().Reverse().SelectMany(p => p.ToolbarItems).ToList();
@@ -97,10 +100,10 @@ namespace FormsHost
                     Line(sb, Add(items, e, "imagebutton", names, Source(ib.Source), true), ib.IsEnabled);
                     return;
                 case Entry entry:
-                    Line(sb, Add(items, e, "entry", names, entry.Text, true), entry.IsEnabled, entry.IsPassword ? "(password)" : Placeholder(entry.Text, entry.Placeholder));
+                    Line(sb, Add(items, e, "entry", names, entry.Text, true), entry.IsEnabled, (entry.IsPassword ? "(password)" : Placeholder(entry.Text, entry.Placeholder)) + (entry.IsFocused ? " (focused)" : ""));
                     return;
                 case Editor editor:
-                    Line(sb, Add(items, e, "editor", names, editor.Text, true), editor.IsEnabled, Placeholder(editor.Text, editor.Placeholder));
+                    Line(sb, Add(items, e, "editor", names, editor.Text, true), editor.IsEnabled, Placeholder(editor.Text, editor.Placeholder) + (editor.IsFocused ? " (focused)" : ""));
                     return;
                 case SearchBar search:
                     Line(sb, Add(items, e, "search", names, search.Text, true), search.IsEnabled);
@@ -286,7 +289,7 @@ namespace FormsHost
         static void Line(StringBuilder sb, ScreenItem item, bool enabled, string extra = null)
         {
             sb.Append("  ").Append(item.Kind).Append(' ').Append(Describe(item, enabled));
-            if (extra != null) sb.Append(' ').Append(extra);
+            if (!string.IsNullOrWhiteSpace(extra)) sb.Append(' ').Append(extra.Trim());
             sb.Append('\n');
         }
 
