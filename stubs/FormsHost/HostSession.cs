@@ -393,9 +393,7 @@ namespace FormsHost
         /// <summary>By number, #name or name, or text shown; elements of the page not shown are found by name for type/pick/date/toggle.</summary>
         ScreenItem Find(string target, Type type, bool hidden)
         {
-            var candidates = items.Where(i => type == null ? i.List == null || i.Kind == "row" : type.IsInstanceOfType(i.Element)).ToList();
-            if (type == typeof(ListView))
-                candidates = items.Where(i => i.List != null).GroupBy(i => i.List).Select(g => new ScreenItem { Element = g.Key, Name = NameOfList(g.Key), Text = "" }).ToList();
+            var candidates = items.Where(i => type == null ? i.Kind != "list" : type.IsInstanceOfType(i.Element)).ToList();
             if (int.TryParse(target, out var n))
                 return type == typeof(ListView) ? candidates.ElementAtOrDefault(n - 1) : items.FirstOrDefault(i => i.Number == n);
             var name = target.TrimStart('#');
@@ -411,12 +409,6 @@ namespace FormsHost
                 if (field?.GetValue(page) is Element e) found = new ScreenItem { Element = e, Name = name };
             }
             return found;
-        }
-
-        string NameOfList(ListView list)
-        {
-            var page = PageText.PageChain(App).LastOrDefault();
-            return page?.GetType().GetFields(BindingFlags.Instance | BindingFlags.Public | BindingFlags.NonPublic).FirstOrDefault(f => f.GetValue(page) == list)?.Name ?? "list";
         }
 
         static bool Enabled(Element e)

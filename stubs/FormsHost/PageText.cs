@@ -178,7 +178,8 @@ namespace FormsHost
         static void RenderList(ListView list, Page page, StringBuilder sb, List<ScreenItem> items, Dictionary<object, string> names)
         {
             var templated = ((ITemplatedItemsView<Cell>)list).TemplatedItems;
-            sb.Append("  list").Append(names.TryGetValue(list, out var n) ? " #" + n : "").Append(" (").Append(templated.Count).Append(" rows)\n");
+            var header = Add(items, list, "list", names, "", false);
+            sb.Append("  list").Append(header.Name != null ? " #" + header.Name : "").Append(" (").Append(templated.Count).Append(" rows)\n");
             for (int i = 0; i < templated.Count; i++)
             {
                 var cell = templated[i];
