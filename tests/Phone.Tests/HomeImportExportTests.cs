@@ -260,6 +260,29 @@ namespace Inventory.Tests
             }
         }
 
+        [Fact]
+        public void RestoreWithAPurchaseOnRecordUnlocksAndFinishesTheRefusedImport()
+        {
+            using (var app = Skipped())
+            {
+                Import(app, Write(app, "sixty.csv", Sixty));
+                Plugin.InAppBilling.CrossInAppBilling.TestPurchases.Add(new Plugin.InAppBilling.InAppBillingPurchase
+                    { ProductId = StartPage.UNLIMITED_PRODUCT_ID, State = Plugin.InAppBilling.PurchaseState.Purchased, PurchaseToken = "test" });
+                try
+                {
+                    app.Do("tap RESTORE PURCHASE");
+                    app.WaitFor("Import complete.");
+                    Assert.Equal(60, app.OnUi(() => App.itemDAO.Count(0)));
+                    Assert.Equal(new[] { "None", "Pantry", "Garage" }, CacheNames(app));
+                    var menu = app.Do("tap Menu");
+                    Assert.Contains("#rateMenuItem \"Rate app\"", menu);
+                    Assert.DoesNotContain("Buy unlimited...", menu);
+                    app.AssertNoErrors();
+                }
+                finally { Plugin.InAppBilling.CrossInAppBilling.TestPurchases.Clear(); }
+            }
+        }
+
         // ---- the import rules (StartPage.loadDataFromString) ------------------------------------
 
         static Tuple<int, string> Load(string text) => StartPage.loadDataFromString(text).Result;
