@@ -29,6 +29,7 @@ Public Class frmlogin
                 Call frmmain.loaddatabase()
                 Call frmmain.refresht()
                 frmmain.Enabled = True
+                enablewindow(frmmain)
                 frmmain.Show()
                 frmmain.BringToFront()
                 Me.Close()
@@ -41,6 +42,15 @@ Public Class frmlogin
         Catch ex As OleDbException
             MessageBox.Show(ex.Message)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Mono leaves a main window that was disabled in its own Load handler deaf to the mouse after
+    ''' it is enabled again, so its window is enabled here directly (no such type elsewhere).
+    ''' </summary>
+    Private Sub enablewindow(ByVal f As Form)
+        Dim x As Type = GetType(Form).Assembly.GetType("System.Windows.Forms.XplatUI")
+        If x IsNot Nothing Then x.GetMethod("EnableWindow", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, New Object() {f.Handle, True})
     End Sub
 
     ''' <summary>Cancel: without a signed-in main window the program ends.</summary>

@@ -253,7 +253,7 @@ Partial Public Class frmmain
         Me.Button1.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.Button1.ForeColor = System.Drawing.Color.White
         Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(160, 32)
+        Me.Button1.Size = New System.Drawing.Size(160, 30)
         Me.Button1.Text = "المخازن"
         Me.Button1.UseVisualStyleBackColor = False
         '
@@ -263,7 +263,7 @@ Partial Public Class frmmain
         Me.Button5.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.Button5.ForeColor = System.Drawing.Color.White
         Me.Button5.Name = "Button5"
-        Me.Button5.Size = New System.Drawing.Size(160, 32)
+        Me.Button5.Size = New System.Drawing.Size(160, 30)
         Me.Button5.Text = "الاصناف"
         Me.Button5.UseVisualStyleBackColor = False
         '
@@ -273,7 +273,7 @@ Partial Public Class frmmain
         Me.Button3.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.Button3.ForeColor = System.Drawing.Color.White
         Me.Button3.Name = "Button3"
-        Me.Button3.Size = New System.Drawing.Size(160, 32)
+        Me.Button3.Size = New System.Drawing.Size(160, 30)
         Me.Button3.Text = "سند الادخال"
         Me.Button3.UseVisualStyleBackColor = False
         '
@@ -283,7 +283,7 @@ Partial Public Class frmmain
         Me.Button4.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.Button4.ForeColor = System.Drawing.Color.White
         Me.Button4.Name = "Button4"
-        Me.Button4.Size = New System.Drawing.Size(160, 32)
+        Me.Button4.Size = New System.Drawing.Size(160, 30)
         Me.Button4.Text = "سند الخروج"
         Me.Button4.UseVisualStyleBackColor = False
         '
@@ -293,7 +293,7 @@ Partial Public Class frmmain
         Me.Button2.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.Button2.ForeColor = System.Drawing.Color.White
         Me.Button2.Name = "Button2"
-        Me.Button2.Size = New System.Drawing.Size(160, 32)
+        Me.Button2.Size = New System.Drawing.Size(160, 30)
         Me.Button2.Text = "الوحدات"
         Me.Button2.UseVisualStyleBackColor = False
         '
@@ -303,7 +303,7 @@ Partial Public Class frmmain
         Me.Button10.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.Button10.ForeColor = System.Drawing.Color.White
         Me.Button10.Name = "Button10"
-        Me.Button10.Size = New System.Drawing.Size(160, 32)
+        Me.Button10.Size = New System.Drawing.Size(160, 30)
         Me.Button10.Text = "المجموعات"
         Me.Button10.UseVisualStyleBackColor = False
         '
@@ -313,7 +313,7 @@ Partial Public Class frmmain
         Me.Button14.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.Button14.ForeColor = System.Drawing.Color.White
         Me.Button14.Name = "Button14"
-        Me.Button14.Size = New System.Drawing.Size(160, 32)
+        Me.Button14.Size = New System.Drawing.Size(160, 30)
         Me.Button14.Text = "تسجيل التالف"
         Me.Button14.UseVisualStyleBackColor = False
         '
@@ -323,7 +323,7 @@ Partial Public Class frmmain
         Me.Button15.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.Button15.ForeColor = System.Drawing.Color.White
         Me.Button15.Name = "Button15"
-        Me.Button15.Size = New System.Drawing.Size(160, 32)
+        Me.Button15.Size = New System.Drawing.Size(160, 30)
         Me.Button15.Text = "المرتجعات"
         Me.Button15.UseVisualStyleBackColor = False
         '
@@ -353,7 +353,7 @@ Partial Public Class frmmain
         Me.Button11.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.Button11.ForeColor = System.Drawing.Color.White
         Me.Button11.Name = "Button11"
-        Me.Button11.Size = New System.Drawing.Size(160, 32)
+        Me.Button11.Size = New System.Drawing.Size(160, 30)
         Me.Button11.Text = "تقرير المدخلات"
         Me.Button11.UseVisualStyleBackColor = False
         '
@@ -363,7 +363,7 @@ Partial Public Class frmmain
         Me.Button12.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.Button12.ForeColor = System.Drawing.Color.White
         Me.Button12.Name = "Button12"
-        Me.Button12.Size = New System.Drawing.Size(160, 32)
+        Me.Button12.Size = New System.Drawing.Size(160, 30)
         Me.Button12.Text = "سند الخروج"
         Me.Button12.UseVisualStyleBackColor = False
         '
@@ -373,7 +373,7 @@ Partial Public Class frmmain
         Me.Button13.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.Button13.ForeColor = System.Drawing.Color.White
         Me.Button13.Name = "Button13"
-        Me.Button13.Size = New System.Drawing.Size(160, 32)
+        Me.Button13.Size = New System.Drawing.Size(160, 30)
         Me.Button13.Text = "تقرير الاصناف"
         Me.Button13.UseVisualStyleBackColor = False
         '
@@ -383,7 +383,7 @@ Partial Public Class frmmain
         Me.Button16.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.Button16.ForeColor = System.Drawing.Color.White
         Me.Button16.Name = "Button16"
-        Me.Button16.Size = New System.Drawing.Size(160, 32)
+        Me.Button16.Size = New System.Drawing.Size(160, 30)
         Me.Button16.Text = "تقرير التالف"
         Me.Button16.UseVisualStyleBackColor = False
         '
@@ -393,7 +393,7 @@ Partial Public Class frmmain
         Me.Button17.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.Button17.ForeColor = System.Drawing.Color.White
         Me.Button17.Name = "Button17"
-        Me.Button17.Size = New System.Drawing.Size(160, 32)
+        Me.Button17.Size = New System.Drawing.Size(160, 30)
         Me.Button17.Text = "تقرير المرتجعات"
         Me.Button17.UseVisualStyleBackColor = False
         '
@@ -403,7 +403,7 @@ Partial Public Class frmmain
         Me.Button18.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.Button18.ForeColor = System.Drawing.Color.White
         Me.Button18.Name = "Button18"
-        Me.Button18.Size = New System.Drawing.Size(160, 32)
+        Me.Button18.Size = New System.Drawing.Size(160, 30)
         Me.Button18.Text = "تقرير المخزن"
         Me.Button18.UseVisualStyleBackColor = False
         '
@@ -413,7 +413,7 @@ Partial Public Class frmmain
         Me.Button20.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.Button20.ForeColor = System.Drawing.Color.White
         Me.Button20.Name = "Button20"
-        Me.Button20.Size = New System.Drawing.Size(160, 32)
+        Me.Button20.Size = New System.Drawing.Size(160, 30)
         Me.Button20.Text = "تقرير الموردين"
         Me.Button20.UseVisualStyleBackColor = False
         '
@@ -423,7 +423,7 @@ Partial Public Class frmmain
         Me.Button21.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.Button21.ForeColor = System.Drawing.Color.White
         Me.Button21.Name = "Button21"
-        Me.Button21.Size = New System.Drawing.Size(160, 32)
+        Me.Button21.Size = New System.Drawing.Size(160, 30)
         Me.Button21.Text = "تقرير المستلمين"
         Me.Button21.UseVisualStyleBackColor = False
         '
@@ -433,7 +433,7 @@ Partial Public Class frmmain
         Me.Button22.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.Button22.ForeColor = System.Drawing.Color.White
         Me.Button22.Name = "Button22"
-        Me.Button22.Size = New System.Drawing.Size(160, 32)
+        Me.Button22.Size = New System.Drawing.Size(160, 30)
         Me.Button22.Text = "تقرير حدود الاصناف"
         Me.Button22.UseVisualStyleBackColor = False
         '
@@ -443,7 +443,7 @@ Partial Public Class frmmain
         Me.Button23.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.Button23.ForeColor = System.Drawing.Color.White
         Me.Button23.Name = "Button23"
-        Me.Button23.Size = New System.Drawing.Size(160, 32)
+        Me.Button23.Size = New System.Drawing.Size(160, 30)
         Me.Button23.Text = "تقرير المرتجعات (2)"
         Me.Button23.UseVisualStyleBackColor = False
         '
@@ -453,7 +453,7 @@ Partial Public Class frmmain
         Me.Button25.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.Button25.ForeColor = System.Drawing.Color.White
         Me.Button25.Name = "Button25"
-        Me.Button25.Size = New System.Drawing.Size(160, 32)
+        Me.Button25.Size = New System.Drawing.Size(160, 30)
         Me.Button25.Text = "نشاط المستلمين"
         Me.Button25.UseVisualStyleBackColor = False
         '
@@ -463,7 +463,7 @@ Partial Public Class frmmain
         Me.Button26.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.Button26.ForeColor = System.Drawing.Color.White
         Me.Button26.Name = "Button26"
-        Me.Button26.Size = New System.Drawing.Size(160, 32)
+        Me.Button26.Size = New System.Drawing.Size(160, 30)
         Me.Button26.Text = "نشاط الموردين"
         Me.Button26.UseVisualStyleBackColor = False
         '
@@ -500,7 +500,7 @@ Partial Public Class frmmain
         Me.Button8.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.Button8.ForeColor = System.Drawing.Color.White
         Me.Button8.Name = "Button8"
-        Me.Button8.Size = New System.Drawing.Size(101, 32)
+        Me.Button8.Size = New System.Drawing.Size(101, 30)
         Me.Button8.Text = "دخول"
         Me.Button8.UseVisualStyleBackColor = False
         '
@@ -510,7 +510,7 @@ Partial Public Class frmmain
         Me.Button7.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.Button7.ForeColor = System.Drawing.Color.White
         Me.Button7.Name = "Button7"
-        Me.Button7.Size = New System.Drawing.Size(101, 32)
+        Me.Button7.Size = New System.Drawing.Size(101, 30)
         Me.Button7.Text = "خروج مؤقت"
         Me.Button7.UseVisualStyleBackColor = False
         '
@@ -520,7 +520,7 @@ Partial Public Class frmmain
         Me.Button9.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.Button9.ForeColor = System.Drawing.Color.White
         Me.Button9.Name = "Button9"
-        Me.Button9.Size = New System.Drawing.Size(101, 32)
+        Me.Button9.Size = New System.Drawing.Size(101, 30)
         Me.Button9.Text = "خروج"
         Me.Button9.UseVisualStyleBackColor = False
         '
@@ -530,7 +530,7 @@ Partial Public Class frmmain
         Me.Button24.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.Button24.ForeColor = System.Drawing.Color.White
         Me.Button24.Name = "Button24"
-        Me.Button24.Size = New System.Drawing.Size(101, 32)
+        Me.Button24.Size = New System.Drawing.Size(101, 30)
         Me.Button24.Text = "حول البرنامج"
         Me.Button24.UseVisualStyleBackColor = False
         '
@@ -540,7 +540,7 @@ Partial Public Class frmmain
         Me.Button19.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.Button19.ForeColor = System.Drawing.Color.White
         Me.Button19.Name = "Button19"
-        Me.Button19.Size = New System.Drawing.Size(101, 32)
+        Me.Button19.Size = New System.Drawing.Size(101, 30)
         Me.Button19.Text = "ملء الشاشة"
         Me.Button19.UseVisualStyleBackColor = False
         '
@@ -777,6 +777,9 @@ Partial Public Class frmmain
         Me.NotifyIcon1.Icon = System.Drawing.SystemIcons.Application
         Me.NotifyIcon1.Text = "برنامج المخازن"
         Me.NotifyIcon1.Visible = True
+        ' The tray icon (and a balloon it showed) is removed while the display is still there when
+        ' the program ends; on Mono its finalizer would otherwise hang the exit.
+        AddHandler System.AppDomain.CurrentDomain.ProcessExit, Sub() Me.NotifyIcon1.Dispose()
         '
         'Timer1
         '
