@@ -53,8 +53,11 @@ Public Class MasterDataTests
     Public Sub J16_WarehousesAddEditDeleteAndList()
         Run(Sub()
                 Prepare()
+                Sql("insert into Inventory (Inv_id,name) values ('W9','yard')")
                 Dim f = Main.frminventory
                 Open(f, Main.Button1)
+                Assert.Equal("yard", Names(f.DataGridView1))
+                Sql("delete from Inventory")
                 f.TextBox1.Text = "W1" : f.TextBox2.Text = "north" : f.TextBox3.Text = "port road"
                 Assert.Equal("", Click(f.Button1))
                 f.TextBox1.Text = "W2" : f.TextBox2.Text = "south"
@@ -81,8 +84,11 @@ Public Class MasterDataTests
                 Sql("insert into Inventory (Inv_id,name) values ('W1','north')")
                 Sql("insert into units (unt_name) values ('box')")
                 Sql("insert into item_groups (grp_name) values ('metal')")
+                Sql("insert into items (item_id,name) values ('9','tape')")
                 Dim f = Main.frmgoods
                 Open(f, Main.Button5)
+                Assert.Equal("tape", Names(f.DataGridView1))
+                Sql("delete from items")
                 f.TextBox1.Text = "1" : f.TextBox2.Text = "nails"
                 f.ComboBox1.Text = "acme" : f.ComboBox2.Text = "north" : f.ComboBox3.Text = "box" : f.ComboBox4.Text = "metal"
                 f.NumericUpDown2.Value = 10 : f.NumericUpDown3.Value = 50 : f.NumericUpDown4.Value = 12
@@ -111,8 +117,11 @@ Public Class MasterDataTests
     Public Sub J18_SuppliersAddEditDeleteAndList()
         Run(Sub()
                 Prepare()
+                Sql("insert into Supp_mast (Supp_id,name) values ('S9','zeta')")
                 Dim f = Main.frmcustom
                 Open(f, Main.btnsupp)
+                Assert.Equal("zeta", Names(f.DataGridView1))
+                Sql("delete from Supp_mast")
                 f.TextBox1.Text = "S1" : f.TextBox2.Text = "acme" : f.TextBox6.Text = "123"
                 Click(f.Button1)
                 f.TextBox1.Text = "S2" : f.TextBox2.Text = "bolt"
@@ -132,8 +141,11 @@ Public Class MasterDataTests
     Public Sub J19_ReceiversAddEditDeleteAndList()
         Run(Sub()
                 Prepare()
+                Sql("insert into Recivers (Rec_id,name) values ('R9','zaid')")
                 Dim f = Main.frmsupp
                 Open(f, Main.btncust)
+                Assert.Equal("zaid", Names(f.DataGridView1))
+                Sql("delete from Recivers")
                 f.TextBox1.Text = "R1" : f.TextBox2.Text = "omar" : f.TextBox5.Text = "900"
                 Click(f.Button1)
                 f.TextBox1.Text = "R2" : f.TextBox2.Text = "sara"
@@ -153,8 +165,11 @@ Public Class MasterDataTests
     Public Sub J20_UnitsAddEditDeleteAndList()
         Run(Sub()
                 Prepare()
+                Sql("insert into units (unt_name) values ('tin')")
                 Dim f = Main.frmunits
                 Open(f, Main.Button2)
+                Assert.Equal("tin", Names(f.DataGridView1))
+                Sql("delete from units")
                 f.TextBox1.Text = "box" : Click(f.Button1)
                 f.TextBox1.Text = "bag" : Click(f.Button1)
                 Assert.Equal("bag;box", Names(f.DataGridView1))
@@ -171,8 +186,11 @@ Public Class MasterDataTests
     Public Sub J21_GroupsAddEditDeleteAndList()
         Run(Sub()
                 Prepare()
+                Sql("insert into item_groups (grp_name) values ('wood')")
                 Dim f = Main.frmchild
                 Open(f, Main.Button10)
+                Assert.Equal("wood", Names(f.DataGridView1))
+                Sql("delete from item_groups")
                 f.TextBox1.Text = "metal" : Click(f.Button1)
                 f.TextBox1.Text = "paper" : Click(f.Button1)
                 Assert.Equal("metal;paper", Names(f.DataGridView1))
