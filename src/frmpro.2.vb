@@ -208,6 +208,8 @@ err:
                 comm = New OleDbCommand(strsql, conn)
                 comm.Parameters.AddWithValue("?", TextBox3.Text)
                 comm.ExecuteNonQuery()
+                comm.CommandText = "delete from Priv where UserName=?"
+                comm.ExecuteNonQuery()
                 warning("تم حذف المستخدم بنجاح باسم " & TextBox3.Text, msgtype.warning_, "", False, 6, "فورم الخصائص")
 
                 conn.Close()
@@ -384,9 +386,9 @@ err:
             comm.Parameters.AddWithValue("?", usern)
             comm.ExecuteNonQuery()
             conn.Close()
-            refi = Convert.ToInt32(60000 * NumericUpDown1.Value)
+            refi = Convert.ToInt32(NumericUpDown1.Value)
 
-            frmmain.Refresh.Interval = refi
+            frmmain.Refresh.Interval = refi * 1000 * 60
         Catch ex As OleDbException
         End Try
     End Sub

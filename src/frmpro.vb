@@ -241,8 +241,8 @@ Partial Public Class frmpro
 
             da.Fill(dsetu, "users")
 
-            DataGridView2.DataMember = "users"
             DataGridView2.DataSource = dsetu
+            DataGridView2.DataMember = "users"
             conn.Close()
             DataGridView2.ForeColor = Drawing.Color.Black
         Catch ex As Exception
