@@ -65,7 +65,7 @@ namespace Inventory.Tests
                 Assert.Contains("\"Items on hand:\"\n  \"4\"\n  \"Desired items:\"\n  \"52\"\n  \"Caches:\"\n  \"2\"", home);
                 Assert.Contains("\"7.5% target Food acquired\"", home);
                 Assert.Contains("\"8.33% target Water acquired\"", home);
-                Assert.Contains("label [5] \"Canned beans\"\n  \"2027-03-01\"", app.Do("tap Expiring"));
+                Assert.Contains("\"Canned beans\"\n  \"2027-03-01\"", app.Do("tap Expiring"));
                 app.Do("tap Canned beans");
                 Assert.IsType<ItemDetailPage>(app.Page);
                 Assert.Contains("Canned beans", app.Screen);
