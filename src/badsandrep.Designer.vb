@@ -52,7 +52,7 @@ Partial Class badsandrep
         Me.CrystalReportViewer1.Location = New System.Drawing.Point(0, 80)
         Me.CrystalReportViewer1.Name = "CrystalReportViewer1"
         Me.CrystalReportViewer1.SelectionFormula = ""
-        Me.CrystalReportViewer1.Size = New System.Drawing.Size(760, 370)
+        Me.CrystalReportViewer1.Size = New System.Drawing.Size(840, 370)
         Me.CrystalReportViewer1.TabIndex = 0
         Me.CrystalReportViewer1.ViewTimeSelectionFormula = ""
         '
@@ -71,7 +71,7 @@ Partial Class badsandrep
         Me.Panel1.Dock = System.Windows.Forms.DockStyle.Top
         Me.Panel1.Location = New System.Drawing.Point(0, 0)
         Me.Panel1.Name = "Panel1"
-        Me.Panel1.Size = New System.Drawing.Size(760, 25)
+        Me.Panel1.Size = New System.Drawing.Size(840, 25)
         Me.Panel1.TabIndex = 1
         '
         'Button1
@@ -82,7 +82,7 @@ Partial Class badsandrep
         Me.Button1.Cursor = System.Windows.Forms.Cursors.Hand
         Me.Button1.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.Button1.ForeColor = System.Drawing.Color.Coral
-        Me.Button1.Location = New System.Drawing.Point(724, 1)
+        Me.Button1.Location = New System.Drawing.Point(804, 1)
         Me.Button1.Name = "Button1"
         Me.Button1.Size = New System.Drawing.Size(30, 20)
         Me.Button1.TabIndex = 0
@@ -96,7 +96,7 @@ Partial Class badsandrep
         Me.Button2.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
         Me.Button2.Cursor = System.Windows.Forms.Cursors.SizeNWSE
         Me.Button2.FlatStyle = System.Windows.Forms.FlatStyle.Flat
-        Me.Button2.Location = New System.Drawing.Point(740, 428)
+        Me.Button2.Location = New System.Drawing.Point(820, 428)
         Me.Button2.Name = "Button2"
         Me.Button2.Size = New System.Drawing.Size(19, 21)
         Me.Button2.TabIndex = 3
@@ -120,14 +120,14 @@ Partial Class badsandrep
         Me.Panel2.Location = New System.Drawing.Point(0, 25)
         Me.Panel2.Name = "Panel2"
         Me.Panel2.RightToLeft = System.Windows.Forms.RightToLeft.Yes
-        Me.Panel2.Size = New System.Drawing.Size(760, 55)
+        Me.Panel2.Size = New System.Drawing.Size(840, 55)
         Me.Panel2.TabIndex = 2
         '
         'Label1
         '
         Me.Label1.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.Label1.AutoSize = True
-        Me.Label1.Location = New System.Drawing.Point(620, 5)
+        Me.Label1.Location = New System.Drawing.Point(700, 5)
         Me.Label1.Name = "Label1"
         Me.Label1.Size = New System.Drawing.Size(120, 15)
         Me.Label1.TabIndex = 0
@@ -136,7 +136,7 @@ Partial Class badsandrep
         'ComboBox1
         '
         Me.ComboBox1.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.ComboBox1.Location = New System.Drawing.Point(620, 23)
+        Me.ComboBox1.Location = New System.Drawing.Point(700, 23)
         Me.ComboBox1.Name = "ComboBox1"
         Me.ComboBox1.Size = New System.Drawing.Size(120, 21)
         Me.ComboBox1.TabIndex = 1
@@ -145,7 +145,7 @@ Partial Class badsandrep
         '
         Me.Label2.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.Label2.AutoSize = True
-        Me.Label2.Location = New System.Drawing.Point(490, 5)
+        Me.Label2.Location = New System.Drawing.Point(570, 5)
         Me.Label2.Name = "Label2"
         Me.Label2.Size = New System.Drawing.Size(120, 15)
         Me.Label2.TabIndex = 2
@@ -154,7 +154,7 @@ Partial Class badsandrep
         'ComboBox2
         '
         Me.ComboBox2.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.ComboBox2.Location = New System.Drawing.Point(490, 23)
+        Me.ComboBox2.Location = New System.Drawing.Point(570, 23)
         Me.ComboBox2.Name = "ComboBox2"
         Me.ComboBox2.Size = New System.Drawing.Size(120, 21)
         Me.ComboBox2.TabIndex = 3
@@ -163,7 +163,7 @@ Partial Class badsandrep
         '
         Me.Label3.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.Label3.AutoSize = True
-        Me.Label3.Location = New System.Drawing.Point(360, 5)
+        Me.Label3.Location = New System.Drawing.Point(440, 5)
         Me.Label3.Name = "Label3"
         Me.Label3.Size = New System.Drawing.Size(120, 15)
         Me.Label3.TabIndex = 4
@@ -172,7 +172,7 @@ Partial Class badsandrep
         'ComboBox3
         '
         Me.ComboBox3.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.ComboBox3.Location = New System.Drawing.Point(360, 23)
+        Me.ComboBox3.Location = New System.Drawing.Point(440, 23)
         Me.ComboBox3.Name = "ComboBox3"
         Me.ComboBox3.Size = New System.Drawing.Size(120, 21)
         Me.ComboBox3.TabIndex = 5
@@ -181,7 +181,7 @@ Partial Class badsandrep
         '
         Me.CheckBox1.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.CheckBox1.AutoSize = True
-        Me.CheckBox1.Location = New System.Drawing.Point(250, 3)
+        Me.CheckBox1.Location = New System.Drawing.Point(330, 3)
         Me.CheckBox1.Name = "CheckBox1"
         Me.CheckBox1.Size = New System.Drawing.Size(100, 18)
         Me.CheckBox1.TabIndex = 6
@@ -191,7 +191,7 @@ Partial Class badsandrep
         '
         Me.DateTimePicker1.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.DateTimePicker1.Format = System.Windows.Forms.DateTimePickerFormat.Short
-        Me.DateTimePicker1.Location = New System.Drawing.Point(250, 23)
+        Me.DateTimePicker1.Location = New System.Drawing.Point(330, 23)
         Me.DateTimePicker1.Name = "DateTimePicker1"
         Me.DateTimePicker1.Size = New System.Drawing.Size(100, 20)
         Me.DateTimePicker1.TabIndex = 7
@@ -200,7 +200,7 @@ Partial Class badsandrep
         '
         Me.Label4.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.Label4.AutoSize = True
-        Me.Label4.Location = New System.Drawing.Point(140, 5)
+        Me.Label4.Location = New System.Drawing.Point(220, 5)
         Me.Label4.Name = "Label4"
         Me.Label4.Size = New System.Drawing.Size(100, 15)
         Me.Label4.TabIndex = 8
@@ -210,7 +210,7 @@ Partial Class badsandrep
         '
         Me.DateTimePicker2.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.DateTimePicker2.Format = System.Windows.Forms.DateTimePickerFormat.Short
-        Me.DateTimePicker2.Location = New System.Drawing.Point(140, 23)
+        Me.DateTimePicker2.Location = New System.Drawing.Point(220, 23)
         Me.DateTimePicker2.Name = "DateTimePicker2"
         Me.DateTimePicker2.Size = New System.Drawing.Size(100, 20)
         Me.DateTimePicker2.TabIndex = 9
@@ -218,28 +218,34 @@ Partial Class badsandrep
         'Button3
         '
         Me.Button3.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.Button3.Location = New System.Drawing.Point(40, 21)
+        Me.Button3.Location = New System.Drawing.Point(120, 21)
         Me.Button3.Name = "Button3"
         Me.Button3.Size = New System.Drawing.Size(90, 25)
         Me.Button3.TabIndex = 10
         Me.Button3.Text = "عرض"
-        Me.Button3.UseVisualStyleBackColor = True
+        Me.Button3.BackColor = System.Drawing.Color.RoyalBlue
+        Me.Button3.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.Button3.ForeColor = System.Drawing.Color.White
+        Me.Button3.UseVisualStyleBackColor = False
         '
         'Button4
         '
         Me.Button4.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.Button4.Location = New System.Drawing.Point(-60, 21)
+        Me.Button4.Location = New System.Drawing.Point(20, 21)
         Me.Button4.Name = "Button4"
         Me.Button4.Size = New System.Drawing.Size(90, 25)
         Me.Button4.TabIndex = 11
         Me.Button4.Text = "طباعة السند"
-        Me.Button4.UseVisualStyleBackColor = True
+        Me.Button4.BackColor = System.Drawing.Color.RoyalBlue
+        Me.Button4.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.Button4.ForeColor = System.Drawing.Color.White
+        Me.Button4.UseVisualStyleBackColor = False
         '
         'badsandrep
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(760, 450)
+        Me.ClientSize = New System.Drawing.Size(840, 450)
         Me.Controls.Add(Me.Button2)
         Me.Controls.Add(Me.CrystalReportViewer1)
         Me.Controls.Add(Me.Panel2)

@@ -221,7 +221,10 @@ Partial Class invreport
         Me.Button3.Size = New System.Drawing.Size(90, 25)
         Me.Button3.TabIndex = 10
         Me.Button3.Text = "عرض"
-        Me.Button3.UseVisualStyleBackColor = True
+        Me.Button3.BackColor = System.Drawing.Color.RoyalBlue
+        Me.Button3.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.Button3.ForeColor = System.Drawing.Color.White
+        Me.Button3.UseVisualStyleBackColor = False
         '
         'invreport
         '

@@ -116,6 +116,9 @@ Partial Public Class outputsand
 
 
     Private Sub outputsand_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' Mono leaves a maximized child window unmapped (never drawn), so it opens in its normal
+        ' size at the place set below.
+        Me.WindowState = FormWindowState.Normal
         ' This runs as a child control inside frmmain rather than as its own window. Parent cannot
         ' be set while TopLevel is True, so this order is needed.
         Me.TopLevel = False

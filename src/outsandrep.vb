@@ -75,7 +75,7 @@ Public Class outsandrep
         ' Fills the area below the toolbar, or goes back to its first size when it already does.
         Dim full As New Rectangle(0, frmmain.Panel3.Height + frmmain.Panel3.Top + 2, frmmain.Width, frmmain.Height - (frmmain.Panel3.Height + frmmain.Panel3.Top + 2))
         If Me.Bounds = full Then
-            Me.Bounds = New Rectangle(10, full.Top, 680, 450)
+            Me.Bounds = New Rectangle(10, full.Top, 710, 450)
         Else
             Me.Bounds = full
         End If

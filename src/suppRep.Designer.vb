@@ -153,7 +153,10 @@ Partial Class suppRep
         Me.Button3.Size = New System.Drawing.Size(90, 25)
         Me.Button3.TabIndex = 4
         Me.Button3.Text = "عرض"
-        Me.Button3.UseVisualStyleBackColor = True
+        Me.Button3.BackColor = System.Drawing.Color.RoyalBlue
+        Me.Button3.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.Button3.ForeColor = System.Drawing.Color.White
+        Me.Button3.UseVisualStyleBackColor = False
         '
         'suppRep
         '
