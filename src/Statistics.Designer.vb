@@ -123,6 +123,7 @@ Partial Class Statistics
         '
         Me.ComboBox1.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.ComboBox1.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.ComboBox1.Items.AddRange(New Object() {"الحد الادنى", "حد الطلب", "الحد الاعلى"})
         Me.ComboBox1.Location = New System.Drawing.Point(420, 23)
         Me.ComboBox1.Name = "ComboBox1"
         Me.ComboBox1.Size = New System.Drawing.Size(120, 21)

@@ -23,6 +23,25 @@ Public Class Statistics
 
     ''' <summary>The limit each entry of ComboBox1 reports on, in the order of the entries.</summary>
     Private ReadOnly limits() As String = {"a.mincount", "a.reorder", "a.maxcount"}
+    Private hooked As Boolean = False
+
+    ''' <summary>
+    ''' frmmain's loadforms makes this window its child. The ticker's "view report" items (vmin,
+    ''' vorder, vmax) only show this window, so each also picks its own limit here.
+    ''' </summary>
+    Private Sub Statistics_ParentChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ParentChanged
+        Dim m As frmmain = TryCast(Me.Parent, frmmain)
+        If m Is Nothing Or hooked Then Exit Sub
+        hooked = True
+        AddHandler m.vmin.Click, Sub() showlimit(0)
+        AddHandler m.vorder.Click, Sub() showlimit(1)
+        AddHandler m.vmax.Click, Sub() showlimit(2)
+    End Sub
+
+    Private Sub showlimit(ByVal k As Integer)
+        ComboBox1.SelectedIndex = k
+        loadreport()
+    End Sub
 
     ''' <summary>
     ''' VisibleChanged fires on hiding as well as on showing; on showing, the filter lists are read
@@ -30,10 +49,7 @@ Public Class Statistics
     ''' </summary>
     Private Sub Statistics_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
         If Me.Visible = False Then Exit Sub
-        If ComboBox1.Items.Count = 0 Then
-            ComboBox1.Items.AddRange(New Object() {"الحد الادنى", "حد الطلب", "الحد الاعلى"})
-            ComboBox1.SelectedIndex = 0
-        End If
+        If ComboBox1.SelectedIndex < 0 Then ComboBox1.SelectedIndex = 0
         fillcombo(ComboBox2, "select distinct Inv_id from items order by Inv_id")
         loadreport()
     End Sub

@@ -194,9 +194,13 @@ Public Class ReportTests
         Run(Sub()
                 Prepare()
                 Main.Statistics.Visible = False
-                Main.vorder.PerformClick()
+                Main.vmax.PerformClick()
                 Assert.True(Main.Statistics.Visible)
+                Assert.Equal("bolts", Shown(Main.Statistics.CrystalReportViewer1, "name"))
+                Main.vorder.PerformClick()
+                Assert.Equal(1, Main.Statistics.ComboBox1.SelectedIndex)
                 Assert.Equal("glue;nails;tape", Shown(Main.Statistics.CrystalReportViewer1, "name"))
+                Main.vmin.PerformClick()
             End Sub)
     End Sub
 
