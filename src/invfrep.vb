@@ -1,5 +1,3 @@
-Imports System.Data.OleDb
-
 Namespace Inventory
 Public Class invfrep
     Private mov As Boolean = False

@@ -1,5 +1,3 @@
-Imports System.Data.OleDb
-
 Namespace Inventory
 Public Class recvRep
     Private mov As Boolean = False
