@@ -153,6 +153,7 @@ Partial Public Class frmmain
         Else
             frlog = True
             Dim newfrm As New frmlogin
+            AddHandler newfrm.FormClosed, Sub() frlog = False
             newfrm.TopMost = True
             newfrm.Show()
         End If

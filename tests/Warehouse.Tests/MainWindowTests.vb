@@ -200,6 +200,11 @@ Public Class MainWindowTests
                 f.Button1.PerformClick()
                 Assert.True(Main.Visible)
                 Assert.True(Main.Enabled)
+                Main.Button7.PerformClick()
+                Main.خروجمؤقتToolStripMenuItem.PerformClick()
+                Assert.Single(Application.OpenForms.OfType(Of frmlogin)(), Function(x) x.Visible)
+                SignIn("admin", "admin")
+                Application.OpenForms.OfType(Of frmlogin)().Single().Close()
             End Sub)
     End Sub
 
