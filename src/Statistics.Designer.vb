@@ -123,6 +123,7 @@ Partial Class Statistics
         '
         Me.ComboBox1.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.ComboBox1.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.ComboBox1.Items.AddRange(New Object() {"الحد الادنى", "حد الطلب", "الحد الاعلى"})
         Me.ComboBox1.Location = New System.Drawing.Point(420, 23)
         Me.ComboBox1.Name = "ComboBox1"
         Me.ComboBox1.Size = New System.Drawing.Size(120, 21)
@@ -154,7 +155,10 @@ Partial Class Statistics
         Me.Button3.Size = New System.Drawing.Size(90, 25)
         Me.Button3.TabIndex = 4
         Me.Button3.Text = "عرض"
-        Me.Button3.UseVisualStyleBackColor = True
+        Me.Button3.BackColor = System.Drawing.Color.RoyalBlue
+        Me.Button3.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.Button3.ForeColor = System.Drawing.Color.White
+        Me.Button3.UseVisualStyleBackColor = False
         '
         'Statistics
         '
