@@ -71,6 +71,8 @@ Public Class SettingsTests
     Public Sub J44_ShowingTheWindowListsTheUsers()
         Run(Sub()
                 AddUser("lister")
+                ' Unbound, as the grid is when the window is first shown.
+                Main.frmpro.DataGridView2.DataSource = Nothing
                 Dim p = Open(0)
                 Assert.Contains("lister", p.ComboBox3.Items.Cast(Of Object).Select(Function(o) CStr(o)))
                 Assert.Contains("lister", p.ComboBox8.Items.Cast(Of Object).Select(Function(o) CStr(o)))
