@@ -166,8 +166,7 @@ Public Class frmincoming
             da.SelectCommand = comm
             dslines.Clear()
             da.Fill(dslines, "lines")
-            DataGridView1.DataMember = "lines"
-            DataGridView1.DataSource = dslines
+            DataGridView1.DataSource = dslines.Tables("lines")
             conn.Close()
         Catch ex As OleDbException
             MessageBox.Show(ex.Message)

@@ -239,57 +239,67 @@ Partial Class frmout
         'Button1
         '
         Me.Button1.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.Button1.ForeColor = System.Drawing.Color.Black
+        Me.Button1.BackColor = System.Drawing.Color.RoyalBlue
+        Me.Button1.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.Button1.ForeColor = System.Drawing.Color.White
         Me.Button1.Location = New System.Drawing.Point(545, 432)
         Me.Button1.Name = "Button1"
         Me.Button1.Size = New System.Drawing.Size(85, 28)
         Me.Button1.TabIndex = 11
         Me.Button1.Text = "اضافة"
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.Button1.UseVisualStyleBackColor = False
         '
         'Button6
         '
         Me.Button6.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.Button6.ForeColor = System.Drawing.Color.Black
+        Me.Button6.BackColor = System.Drawing.Color.RoyalBlue
+        Me.Button6.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.Button6.ForeColor = System.Drawing.Color.White
         Me.Button6.Location = New System.Drawing.Point(450, 432)
         Me.Button6.Name = "Button6"
         Me.Button6.Size = New System.Drawing.Size(85, 28)
         Me.Button6.TabIndex = 12
         Me.Button6.Text = "تعديل"
-        Me.Button6.UseVisualStyleBackColor = True
+        Me.Button6.UseVisualStyleBackColor = False
         '
         'Button9
         '
         Me.Button9.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.Button9.ForeColor = System.Drawing.Color.Black
+        Me.Button9.BackColor = System.Drawing.Color.RoyalBlue
+        Me.Button9.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.Button9.ForeColor = System.Drawing.Color.White
         Me.Button9.Location = New System.Drawing.Point(355, 432)
         Me.Button9.Name = "Button9"
         Me.Button9.Size = New System.Drawing.Size(85, 28)
         Me.Button9.TabIndex = 13
         Me.Button9.Text = "حذف"
-        Me.Button9.UseVisualStyleBackColor = True
+        Me.Button9.UseVisualStyleBackColor = False
         '
         'Button4
         '
         Me.Button4.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.Button4.ForeColor = System.Drawing.Color.Black
+        Me.Button4.BackColor = System.Drawing.Color.RoyalBlue
+        Me.Button4.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.Button4.ForeColor = System.Drawing.Color.White
         Me.Button4.Location = New System.Drawing.Point(260, 432)
         Me.Button4.Name = "Button4"
         Me.Button4.Size = New System.Drawing.Size(85, 28)
         Me.Button4.TabIndex = 14
         Me.Button4.Text = "عرض السند"
-        Me.Button4.UseVisualStyleBackColor = True
+        Me.Button4.UseVisualStyleBackColor = False
         '
         'Button5
         '
         Me.Button5.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.Button5.ForeColor = System.Drawing.Color.Black
+        Me.Button5.BackColor = System.Drawing.Color.RoyalBlue
+        Me.Button5.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.Button5.ForeColor = System.Drawing.Color.White
         Me.Button5.Location = New System.Drawing.Point(165, 432)
         Me.Button5.Name = "Button5"
         Me.Button5.Size = New System.Drawing.Size(85, 28)
         Me.Button5.TabIndex = 15
         Me.Button5.Text = "طباعة"
-        Me.Button5.UseVisualStyleBackColor = True
+        Me.Button5.UseVisualStyleBackColor = False
         '
         'Button3
         '

@@ -159,8 +159,7 @@ Public Class frmreturns
             da.SelectCommand = comm
             dslines.Clear()
             da.Fill(dslines, "lines")
-            DataGridView1.DataMember = "lines"
-            DataGridView1.DataSource = dslines
+            DataGridView1.DataSource = dslines.Tables("lines")
             conn.Close()
         Catch ex As OleDbException
             MessageBox.Show(ex.Message)
