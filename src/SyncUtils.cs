@@ -39,7 +39,7 @@ namespace Inventory
             public int LocalSerial = -1;
             public bool AwaitingAccountCode;
             public bool AwaitingNewPasswordCode;
-            public bool SignedOut;
+            public bool SignInFailed;
         }
 
         /// <summary>One row of the sync delta CSV. ExpiredDate "" means no expiry.</summary>
@@ -63,6 +63,7 @@ namespace Inventory
 
         public static Task InitState()
         {
+            needsRetry = false;
             CurrentState = new SyncState
             {
                 SyncOn = Preferences.Get("sync-on", false),
@@ -72,7 +73,7 @@ namespace Inventory
                 LocalSerial = Preferences.Get("sync-local-serial", -1),
                 AwaitingAccountCode = Preferences.Get("sync-awaiting-account-code", false),
                 AwaitingNewPasswordCode = Preferences.Get("sync-awaiting-password-code", false),
-                SignedOut = Preferences.Get("sync-signed-out", false),
+                SignInFailed = Preferences.Get("sync-sign-in-failed", false),
             };
             int state = DetermineCurrentState();
             SendStatus(state);
@@ -88,7 +89,7 @@ namespace Inventory
             if (!CurrentState.SyncOn) return 4;
             if (CurrentState.AwaitingAccountCode) return 5;
             if (CurrentState.AwaitingNewPasswordCode) return 6;
-            if (string.IsNullOrEmpty(CurrentState.Token)) return CurrentState.SignedOut ? 8 : 7;
+            if (string.IsNullOrEmpty(CurrentState.Token)) return CurrentState.SignInFailed ? 8 : 7;
             if (Connectivity.NetworkAccess != NetworkAccess.Internet) return 2;
             return needsRetry ? 1 : 0;
         }
@@ -104,10 +105,10 @@ namespace Inventory
                 case 3: s.AwaitingAccountCode = false; break;
                 case 4: s.AwaitingNewPasswordCode = true; break;
                 case 5:
-                case 6: s.AwaitingAccountCode = false; s.AwaitingNewPasswordCode = false; s.SignedOut = false; break;
+                case 6: s.AwaitingAccountCode = false; s.AwaitingNewPasswordCode = false; s.SignInFailed = false; break;
                 case 7:
                 case 8:
-                    s.Token = null; s.AccessToken = null; s.Password = null; s.SignedOut = true; s.LocalSerial = -1;
+                    s.Token = null; s.AccessToken = null; s.Password = null; s.SignInFailed = syncEvent == 7; s.LocalSerial = -1;
                     needsRetry = false;
                     AWSUtils.SyncAccountId = "";
                     AWSUtils.ClearSyncCredentials();
@@ -132,7 +133,7 @@ namespace Inventory
             Preferences.Set("sync-local-serial", s.LocalSerial);
             Preferences.Set("sync-awaiting-account-code", s.AwaitingAccountCode);
             Preferences.Set("sync-awaiting-password-code", s.AwaitingNewPasswordCode);
-            Preferences.Set("sync-signed-out", s.SignedOut);
+            Preferences.Set("sync-sign-in-failed", s.SignInFailed);
         }
 
         /// <summary>
