@@ -47,7 +47,7 @@ namespace Inventory.Tests
             CrossInAppBilling.TestPurchases.Add(new InAppBillingPurchase { ProductId = "iw20200528", State = PurchaseState.Purchased, PurchaseToken = "t" });
             app.Do("tap " + gatedSwitch);
             app.Do("tap RESTORE PURCHASE");
-            app.WaitFor("Thanks for purchasing");
+            Assert.Contains("Thanks for purchasing", app.WaitFor("Thanks for purchasing"));
             app.Do("tap OK");
         }
 
@@ -74,10 +74,12 @@ namespace Inventory.Tests
             return email;
         }
 
+        public static AmazonDynamoDBClient Dynamo() => new AmazonDynamoDBClient(new Amazon.Runtime.BasicAWSCredentials("k", "s"), ServiceUrls.DynamoDBConfig(Amazon.RegionEndpoint.USWest2));
+
         /// <summary>The account's records in iw-sync-data, by serial.</summary>
         public static List<Dictionary<string, AttributeValue>> Records(string accountId)
         {
-            using (var client = new AmazonDynamoDBClient(new Amazon.Runtime.BasicAWSCredentials("k", "s"), ServiceUrls.DynamoDBConfig(Amazon.RegionEndpoint.USWest2)))
+            using (var client = Dynamo())
             {
                 return client.QueryAsync(new QueryRequest
                 {
@@ -299,7 +301,7 @@ namespace Inventory.Tests
                 NewAccount(app);
                 string account = app.OnUi(() => AWSUtils.SyncAccountId);
                 app.Do("back");
-                var client = new AmazonDynamoDBClient(new Amazon.Runtime.BasicAWSCredentials("k", "s"), ServiceUrls.DynamoDBConfig(Amazon.RegionEndpoint.USWest2));
+                var client = Dynamo();
                 var held = AWSUtils.AcquireLockAsync(client, account, TimeSpan.FromMinutes(1)).Result;
                 Assert.NotNull(held);
                 Assert.Null(AWSUtils.AcquireLockAsync(client, account, TimeSpan.FromMinutes(1)).Result);
