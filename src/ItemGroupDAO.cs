@@ -293,12 +293,17 @@ namespace Inventory
             {
                 return null;
             }
-            ItemGroup itemGroup = db.Table<ItemGroup>().Where(i => i.QuickIndex == index).First();
-            if (deep)
+            // An import replaces every group while holding this DAO's lock
+            // (StartPage.populateDBfromInventoryObject), so a refresh waits for the new groups.
+            lock (this)
             {
-                populateRAMHelper(itemGroup, true);
+                ItemGroup itemGroup = db.Table<ItemGroup>().Where(i => i.QuickIndex == index).First();
+                if (deep)
+                {
+                    populateRAMHelper(itemGroup, true);
+                }
+                return itemGroup;
             }
-            return itemGroup;
         }
 
         public ItemGroup GetForNameForParentId(string name, int parentGroupId)

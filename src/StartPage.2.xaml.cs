@@ -427,33 +427,38 @@ namespace Inventory
         /// </summary>
         public static void populateDBfromInventoryObject(Inventory inventory, bool setPreferences = true)
         {
-            App.itemDAO.Delete();
-            App.itemGroupDAO.Delete();
-            App.cacheDAO.Delete();
-            App.customUnitDAO.Delete();
-            foreach (var itemGroup in inventory.rootGroups)
+            // Held until everything is written: readers of the quick groups (ItemGroupDAO.GetQuick)
+            // wait instead of meeting the store half replaced.
+            lock (App.itemGroupDAO)
             {
-                populateDBHelper(itemGroup, App.itemGroupDAO);
-            }
-            foreach (var cache in inventory.caches)
-            {
-                App.cacheDAO.Save(cache, false);
-            }
-            // The cache change notice goes out after the caches are saved and before the custom
-            // units. The import notice goes out last, after everything is written.
-            MessagingCenter.Send(new CachesChangeMessage(), "CachesChangeMessage");
-            if (inventory.customUnits != null) 
-            {
-                foreach (var customUnit in inventory.customUnits)
+                App.itemDAO.Delete();
+                App.itemGroupDAO.Delete();
+                App.cacheDAO.Delete();
+                App.customUnitDAO.Delete();
+                foreach (var itemGroup in inventory.rootGroups)
                 {
-                    App.customUnitDAO.Save(customUnit, true);    // Set the override setting for import
+                    populateDBHelper(itemGroup, App.itemGroupDAO);
                 }
+                foreach (var cache in inventory.caches)
+                {
+                    App.cacheDAO.Save(cache, false);
+                }
+                // The cache change notice goes out after the caches are saved and before the custom
+                // units. The import notice goes out last, after everything is written.
+                MessagingCenter.Send(new CachesChangeMessage(), "CachesChangeMessage");
+                if (inventory.customUnits != null) 
+                {
+                    foreach (var customUnit in inventory.customUnits)
+                    {
+                        App.customUnitDAO.Save(customUnit, true);    // Set the override setting for import
+                    }
+                }
+                if (setPreferences)
+                {
+                    Preferences.Set("metric", inventory.metric);
+                }
+                MessagingCenter.Send(new InventoryImportedMessage(), "InventoryImportedMessage");
             }
-            if (setPreferences)
-            {
-                Preferences.Set("metric", inventory.metric);
-            }
-            MessagingCenter.Send(new InventoryImportedMessage(), "InventoryImportedMessage");
         }
 
         private static void populateDBHelper(ItemGroup itemGroup, ItemGroupDAO itemGroupDAO)
