@@ -1,5 +1,6 @@
 using System;
 using System.IO;
+using System.Reflection;
 using FormsHost;
 using Xamarin.Essentials;
 using Xamarin.Forms;
@@ -52,6 +53,9 @@ namespace Inventory.Desktop
                 var result = ZXingScannerView.Current.ScanFile(path);
                 return result == null ? "no barcode found in " + path : "scanned " + result.Text;
             };
+            // A new run, as a new process would start it: the pages of an earlier run in this process
+            // (tests start many) no longer hear the network change and sync or update for this one.
+            typeof(Connectivity).GetField(nameof(Connectivity.ConnectivityChanged), BindingFlags.Static | BindingFlags.NonPublic)?.SetValue(null, null);
             session.ExtraCommands["network"] = state =>
             {
                 Connectivity.SetNetworkAccess(state.Trim() == "off" ? NetworkAccess.None : NetworkAccess.Internet);

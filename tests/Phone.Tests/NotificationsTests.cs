@@ -62,6 +62,7 @@ namespace Inventory.Tests
                 Assert.Equal(Tag(33), Expirations(Topic(app)));
                 Assert.Equal(7, app.OnUi(() => Preferences.Get("expiry-notifications-days", 30)));
                 app.Do("tap #notificationsButton");
+                app.WaitFor("#notificationsButton \"ic_check_box_unchecked.png\"\n  \"OFF\"");
                 app.AssertNoErrors();
             }
         }

@@ -37,7 +37,8 @@ namespace Inventory.Tests
             if (app.Session.WaitFor(screen => screen.Contains("tabs:") || screen.Contains("Welcome"), 10000).Contains("Welcome to Inventory Wolf!")) { app.Do("tap CANCEL"); app.Do("tap YES"); app.WaitFor("tabs:"); }
             app.Do("tap Menu");
             app.Do("tap Settings");
-            app.WaitFor("#syncButton");
+            // The notifications switch stays disabled until the page's first status comes back.
+            app.Session.WaitFor(s => s.Split('\n').Any(l => l.Contains("#notificationsButton") && !l.EndsWith("(disabled)")));
             return app;
         }
 
