@@ -163,8 +163,9 @@ namespace Inventory
                 await Task.Delay(1).ConfigureAwait(false);
 
                 // The Add and Jump toolbar actions use this group. It is the selected quick group,
-                // or in all-categories mode the first root group.
-                defaultItemAddGroup = null;
+                // or in all-categories mode the first root group. It is chosen here and set once
+                // found, so an Add tapped during the load still finds the previous group.
+                ItemGroup addGroup = null;
                 for (int index = 0; index < 3; index++)
                 {
                     if (selectedQuickGroupIndex == index)
@@ -173,7 +174,7 @@ namespace Inventory
                         // Only the selected group is fetched with true and expanded into the list.
                         // The others supply only their titles.
                         ItemGroup itemGroup = App.itemGroupDAO.GetQuick(index + 1, true);
-                        defaultItemAddGroup = itemGroup;
+                        addGroup = itemGroup;
                         buildQuickList(itemGroup);
                         quickLabelTitles[index] = itemGroup.Name;
                         quickLabelSelected[index] = true;
@@ -193,9 +194,9 @@ namespace Inventory
                     List<ItemGroup> rootItemGroups = App.itemGroupDAO.RootGroups(true, true);
                     foreach (ItemGroup itemGroup in rootItemGroups)
                     {
-                        if (defaultItemAddGroup == null)
+                        if (addGroup == null)
                         {
-                            defaultItemAddGroup = itemGroup;
+                            addGroup = itemGroup;
                         }
 
                         itemModels.Add(new ItemModel(itemGroup));
@@ -217,6 +218,7 @@ namespace Inventory
                 {
                     quickLabelSelected[3] = false;
                 }
+                defaultItemAddGroup = addGroup;
 
                 MainThread.BeginInvokeOnMainThread(() =>
                 {

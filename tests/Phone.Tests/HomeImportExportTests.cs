@@ -236,6 +236,7 @@ namespace Inventory.Tests
                 Assert.Contains("\"Items on hand:\"\n  \"3\"", app.Do("tap OK"));
                 app.Do("tab Inventory");
                 app.Do("tap All");
+                app.WaitFor("Camping");
                 var camping = app.Do("row list Camping");
                 Assert.Contains("Camp stove", camping);
                 Assert.Contains("Fuel canister", camping);

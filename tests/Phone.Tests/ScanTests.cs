@@ -29,6 +29,8 @@ namespace Inventory.Tests
                 app.Do("tap YES");
                 app.WaitFor("tabs:");
                 app.Do("tab Inventory");
+                // Add uses the group the background load picks, shown as the first quick label.
+                app.WaitFor("#quick0Label \"Food\"");
             }
             app.Do("tap Add");
             app.Do("tap SCAN BARCODE");

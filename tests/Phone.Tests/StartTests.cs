@@ -1,3 +1,4 @@
+using System.Linq;
 using Xunit;
 
 namespace Inventory.Tests
@@ -33,7 +34,9 @@ namespace Inventory.Tests
                 Assert.Contains("tabs: *1 Home  2 Inventory  3 Caches  4 Reports", app.Screen);
                 var food = app.OnUi(() => App.itemGroupDAO.GetQuick(1, true));
                 Assert.NotEmpty(food.ChildGroups);
-                var inventory = app.Do("tab Inventory");
+                app.Do("tab Inventory");
+                // The list is loaded in the background after the tab appears.
+                var inventory = app.Session.WaitFor(s => food.ChildGroups.All(g => s.Contains("\"" + g.Name + " |")));
                 foreach (var group in food.ChildGroups)
                     Assert.Contains("\"" + group.Name + " |", inventory);
                 app.AssertNoErrors();
@@ -59,7 +62,8 @@ namespace Inventory.Tests
             using (var app = PhoneApp.Start())
             {
                 Skip(app);
-                Assert.Contains("#quick0Label \"Food\"", app.Do("tab 2"));
+                app.Do("tab 2");
+                Assert.Contains("#quick0Label \"Food\"", app.WaitFor("#quick0Label \"Food\""));
                 Assert.IsType<InventoryPage>(app.Page);
                 Assert.Contains("\"Shelter-in-place |", app.Do("tab 3"));
                 Assert.IsType<CachesPage>(app.Page);
