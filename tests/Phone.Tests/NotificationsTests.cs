@@ -115,6 +115,7 @@ namespace Inventory.Tests
                 string Search()
                 {
                     app.Do("tab Inventory");
+                    app.WaitFor("#quick0Label \"Food\"");
                     app.Do("tap Add");
                     string screen = app.Do("type #searchEntry rice");
                     app.Do("tap OK");
