@@ -1,11 +1,13 @@
-Imports System.Data.OleDb
 Namespace Inventory
 Public Class frmchild_inventory
-    Dim mov As Boolean = False
-    Dim x, y As Integer
     Dim dset As New DataSet
     ' grp_id of the row picked in the grid; 0 while none is picked.
     Dim key As Long = 0
+
+    Public Sub New()
+        InitializeComponent()
+        titlebar(Me, Panel1, btnclose, btnsize, False)
+    End Sub
 
 #Region "item_groups"
     Private Sub frmchild_inventory_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
@@ -13,18 +15,7 @@ Public Class frmchild_inventory
     End Sub
 
     Sub fillgrid()
-        Try
-            connect()
-            Dim comm As New OleDbCommand("select grp_id as [الرقم],grp_name as [اسم المجموعة] from item_groups order by grp_name", conn)
-            Dim da As New OleDbDataAdapter
-            da.SelectCommand = comm
-            dset.Clear()
-            da.Fill(dset, "item_groups")
-            conn.Close()
-            DataGridView1.DataSource = dset.Tables("item_groups")
-        Catch ex As OleDbException
-            MessageBox.Show(ex.Message)
-        End Try
+        showtable(dset, "item_groups", DataGridView1, "select grp_id as [الرقم],grp_name as [اسم المجموعة] from item_groups order by grp_name")
     End Sub
 
     Sub clearall()
@@ -33,41 +24,16 @@ Public Class frmchild_inventory
     End Sub
 
     Function checkempty() As Boolean
-        If Trim(TextBox1.Text) = "" Then
-            MessageBox.Show("الرجاء ادخال اسم المجموعة", "اسم المجموعة", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            TextBox1.Focus()
-            Return False
-        End If
-        Return True
+        Return need(Trim(TextBox1.Text) <> "", TextBox1, "الرجاء ادخال اسم المجموعة", "اسم المجموعة")
     End Function
 
     Function checkpicked() As Boolean
-        If key = 0 Then
-            MessageBox.Show("الرجاء اختيار المجموعة من الجدول", "المجموعات", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            Return False
-        End If
-        Return True
+        Return need(key <> 0, Nothing, "الرجاء اختيار المجموعة من الجدول", "المجموعات")
     End Function
 
     ' False when another group already has this name.
     Function checkthere() As Boolean
-        Try
-            connect()
-            Dim comm As New OleDbCommand("select * from item_groups where grp_name=? and grp_id<>?", conn)
-            comm.Parameters.AddWithValue("?", Trim(TextBox1.Text))
-            comm.Parameters.AddWithValue("?", key)
-            Dim drr As OleDbDataReader = comm.ExecuteReader
-            Dim there As Boolean = drr.HasRows
-            conn.Close()
-            If there Then
-                MessageBox.Show("هذه المجموعة موجودة فعليا", "مجموعة موجودة", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                Return False
-            End If
-            Return True
-        Catch ex As OleDbException
-            MessageBox.Show(ex.Message)
-            Return False
-        End Try
+        Return isfree(Nothing, "هذه المجموعة موجودة فعليا", "مجموعة موجودة", "select * from item_groups where grp_name=? and grp_id<>?", Trim(TextBox1.Text), key)
     End Function
 
     Private Sub DataGridView1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGridView1.DoubleClick
@@ -79,102 +45,24 @@ Public Class frmchild_inventory
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         key = 0
-        If checkempty() AndAlso checkthere() Then
-            Try
-                connect()
-                Dim comm As New OleDbCommand("insert into item_groups (grp_name) values(?)", conn)
-                comm.Parameters.AddWithValue("?", Trim(TextBox1.Text))
-                comm.ExecuteNonQuery()
-                warning("تم اضافة المجموعة بنجاح باسم " & TextBox1.Text, msgtype.iformation_, "", False, 9, "فورم المجموعات")
-                conn.Close()
-                clearall()
-                fillgrid()
-            Catch ex As OleDbException
-                MessageBox.Show(ex.Message)
-            End Try
+        If checkempty() AndAlso checkthere() AndAlso writerow("تم اضافة المجموعة بنجاح باسم " & TextBox1.Text, msgtype.iformation_, 9, "فورم المجموعات", "insert into item_groups (grp_name) values(?)", Trim(TextBox1.Text)) Then
+            clearall()
+            fillgrid()
         End If
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
-        If checkpicked() AndAlso checkempty() AndAlso checkthere() Then
-            Try
-                connect()
-                Dim comm As New OleDbCommand("update item_groups set grp_name=? where grp_id=?", conn)
-                comm.Parameters.AddWithValue("?", Trim(TextBox1.Text))
-                comm.Parameters.AddWithValue("?", key)
-                comm.ExecuteNonQuery()
-                warning("تم تعديل المجموعة بنجاح باسم " & TextBox1.Text, msgtype.iformation_, "", False, 10, "فورم المجموعات")
-                conn.Close()
-                clearall()
-                fillgrid()
-            Catch ex As OleDbException
-                MessageBox.Show(ex.Message)
-            End Try
+        If checkpicked() AndAlso checkempty() AndAlso checkthere() AndAlso writerow("تم تعديل المجموعة بنجاح باسم " & TextBox1.Text, msgtype.iformation_, 10, "فورم المجموعات", "update item_groups set grp_name=? where grp_id=?", Trim(TextBox1.Text), key) Then
+            clearall()
+            fillgrid()
         End If
     End Sub
 
     Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
-        If Not checkpicked() Then Exit Sub
-        If MessageBox.Show("هل انت متاكد من حذف هذه المجموعة", "حذف", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
-            Try
-                connect()
-                Dim comm As New OleDbCommand("delete from item_groups where grp_id=?", conn)
-                comm.Parameters.AddWithValue("?", key)
-                comm.ExecuteNonQuery()
-                warning("تم حذف المجموعة بنجاح باسم " & TextBox1.Text, msgtype.warning_, "", False, 6, "فورم المجموعات")
-                conn.Close()
-                clearall()
-                fillgrid()
-            Catch ex As OleDbException
-                MessageBox.Show(ex.Message)
-            End Try
+        If checkpicked() AndAlso deleterow("هل انت متاكد من حذف هذه المجموعة", "تم حذف المجموعة بنجاح باسم " & TextBox1.Text, "فورم المجموعات", "delete from item_groups where grp_id=?", key) Then
+            clearall()
+            fillgrid()
         End If
-    End Sub
-#End Region
-
-#Region "title bar"
-    Private Sub btnclose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnclose.Click
-        Me.Visible = False
-    End Sub
-
-    Private Sub btnsize_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnsize.MouseDown
-        mov = True
-    End Sub
-
-    Private Sub btnsize_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnsize.MouseMove
-        If mov = True Then
-            Me.Bounds = New Rectangle(Me.Left, Me.Top, Cursor.Position.X - frmmain.Left - Me.Left, Cursor.Position.Y - frmmain.Top - Me.Top)
-            Me.Refresh()
-        End If
-    End Sub
-
-    Private Sub btnsize_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnsize.MouseUp
-        mov = False
-    End Sub
-
-    Private Sub Panel1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Panel1.DoubleClick
-        Me.Location = New Point((frmmain.Width \ 2) - (Me.Width \ 2), (frmmain.Height \ 2) - (Me.Height \ 2))
-    End Sub
-
-    Private Sub Panel1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Panel1.MouseDown
-        mov = True
-        Me.BringToFront()
-        x = e.X
-        y = e.Y
-    End Sub
-
-    Private Sub Panel1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Panel1.MouseMove
-        If mov = True Then
-            Me.Location = New Point(Cursor.Position.X - x - frmmain.Left, Cursor.Position.Y - y - frmmain.Top)
-        End If
-    End Sub
-
-    Private Sub Panel1_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Panel1.MouseUp
-        mov = False
-    End Sub
-
-    Private Sub Panel1_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Panel1.Paint
-        e.Graphics.DrawString(Me.Text, Me.Font, Brushes.White, 10, Panel1.Height \ 4)
     End Sub
 #End Region
 End Class

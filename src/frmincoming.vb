@@ -5,13 +5,16 @@ Namespace Inventory
 ''' In_id. The summed quantities feed the stock report and the main window's limits ticker.
 ''' </summary>
 Public Class frmincoming
-    Dim mov As Boolean = False
-    Dim x, y As Integer
     ''' <summary>trn of the line picked in the grid; 0 when none is picked.</summary>
     Dim trn As Integer
     ''' <summary>Master data behind the lists, and the lines of the voucher shown.</summary>
     Dim dsmast As New DataSet
     Dim dslines As New DataSet
+
+    Public Sub New()
+        InitializeComponent()
+        titlebar(Me, Panel1, Button1, Button2, True)
+    End Sub
 
     Private Sub frmincoming_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
         If Me.Visible = False Then Exit Sub
@@ -19,59 +22,12 @@ Public Class frmincoming
         Button3.Enabled = in_add
         Button4.Enabled = in_edt
         Button5.Enabled = in_del
-        fillmaster()
+        fillmaster(dsmast, "Supp_mast", "Supp_id", ComboBox1, ComboBox2, "name", ComboBox3, ComboBox4, ComboBox5)
     End Sub
 
-    ''' <summary>Fills the suppliers, warehouses, items, groups and units lists from their tables.</summary>
-    Sub fillmaster()
-        Try
-            connect()
-            Dim da As New OleDbDataAdapter
-            dsmast.Clear()
-            da.SelectCommand = New OleDbCommand("select Supp_id,name from Supp_mast order by name", conn)
-            da.Fill(dsmast, "supp")
-            da.SelectCommand = New OleDbCommand("select Inv_id,name from Inventory order by name", conn)
-            da.Fill(dsmast, "inv")
-            da.SelectCommand = New OleDbCommand("select item_id,name,unitt,i_type from items order by name", conn)
-            da.Fill(dsmast, "items")
-            da.SelectCommand = New OleDbCommand("select grp_name from item_groups order by grp_name", conn)
-            da.Fill(dsmast, "groups")
-            da.SelectCommand = New OleDbCommand("select unt_name from units order by unt_name", conn)
-            da.Fill(dsmast, "units")
-            conn.Close()
-            bindlist(ComboBox1, "supp", "name", "Supp_id")
-            bindlist(ComboBox2, "inv", "name", "name")
-            bindlist(ComboBox3, "items", "name", "item_id")
-            bindlist(ComboBox4, "groups", "grp_name", "grp_name")
-            bindlist(ComboBox5, "units", "unt_name", "unt_name")
-        Catch ex As OleDbException
-            MessageBox.Show(ex.Message)
-        End Try
-    End Sub
-
-    Sub bindlist(ByVal box As ComboBox, ByVal table As String, ByVal shown As String, ByVal value As String)
-        If box.DataSource IsNot Nothing Then Exit Sub
-        box.DisplayMember = shown
-        box.ValueMember = value
-        box.DataSource = dsmast.Tables(table)
-    End Sub
-
-    ''' <summary>Choosing an item brings its group and unit from the items table.</summary>
     Private Sub ComboBox3_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBox3.SelectionChangeCommitted
-        Dim item As DataRowView = ComboBox3.SelectedItem
-        If item Is Nothing Then Exit Sub
-        ComboBox4.SelectedValue = item("i_type") & ""
-        ComboBox5.SelectedValue = item("unitt") & ""
+        pickitem(ComboBox3, ComboBox4, ComboBox5)
     End Sub
-
-    ''' <summary>A line needs the voucher number, an item and a numeric quantity.</summary>
-    Public Function checkempty()
-        If Trim(TextBox1.Text) = "" Or ComboBox3.SelectedIndex < 0 Or Not IsNumeric(TextBox2.Text) Then
-            Return False
-        Else
-            Return True
-        End If
-    End Function
 
     ''' <summary>Adds the line's values in the order of the columns that insert and update name.</summary>
     Sub addvalues(ByVal comm As OleDbCommand)
@@ -90,62 +46,25 @@ Public Class frmincoming
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
-        If checkempty() Then
-            Try
-                connect()
-                Dim comm As New OleDbCommand("insert into Inv_Coming (In_id,In_date,lbo_num,Sup_id,Sup_name,Inv_name,item_id,item_name,i_type,quant,Descr,unitt) values (?,?,?,?,?,?,?,?,?,?,?,?)", conn)
-                addvalues(comm)
-                comm.ExecuteNonQuery()
-                conn.Close()
-                TextBox2.Text = ""
-                TextBox3.Text = ""
-                fillgrid()
-                frmmain.refreshbar()
-            Catch ex As OleDbException
-                MessageBox.Show(ex.Message)
-            End Try
-        Else
-            MessageBox.Show("الرجاء ملئ رقم السند و الصنف و الكمية", "ملئ الحقول", MessageBoxButtons.OK, MessageBoxIcon.Hand)
+        If saveline(lineok(TextBox1, ComboBox3, TextBox2), -1, "insert into Inv_Coming (In_id,In_date,lbo_num,Sup_id,Sup_name,Inv_name,item_id,item_name,i_type,quant,Descr,unitt) values (?,?,?,?,?,?,?,?,?,?,?,?)", AddressOf addvalues) Then
+            TextBox2.Text = ""
+            TextBox3.Text = ""
+            fillgrid()
+            frmmain.refreshbar()
         End If
     End Sub
 
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
-        If trn = 0 Then
-            MessageBox.Show("الرجاء اختيار سطر من السند", "اختيار", MessageBoxButtons.OK, MessageBoxIcon.Hand)
-        ElseIf checkempty() Then
-            Try
-                connect()
-                Dim comm As New OleDbCommand("update Inv_Coming set In_id=?,In_date=?,lbo_num=?,Sup_id=?,Sup_name=?,Inv_name=?,item_id=?,item_name=?,i_type=?,quant=?,Descr=?,unitt=? where trn=?", conn)
-                addvalues(comm)
-                comm.Parameters.AddWithValue("?", trn)
-                comm.ExecuteNonQuery()
-                conn.Close()
-                fillgrid()
-                frmmain.refreshbar()
-            Catch ex As OleDbException
-                MessageBox.Show(ex.Message)
-            End Try
-        Else
-            MessageBox.Show("الرجاء ملئ رقم السند و الصنف و الكمية", "ملئ الحقول", MessageBoxButtons.OK, MessageBoxIcon.Hand)
+        If saveline(lineok(TextBox1, ComboBox3, TextBox2), trn, "update Inv_Coming set In_id=?,In_date=?,lbo_num=?,Sup_id=?,Sup_name=?,Inv_name=?,item_id=?,item_name=?,i_type=?,quant=?,Descr=?,unitt=? where trn=?", AddressOf addvalues) Then
+            fillgrid()
+            frmmain.refreshbar()
         End If
     End Sub
 
     Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
-        If trn = 0 Then
-            MessageBox.Show("الرجاء اختيار سطر من السند", "اختيار", MessageBoxButtons.OK, MessageBoxIcon.Hand)
-        ElseIf MessageBox.Show("هل انت متاكد من حذف هذا السطر", "حذف", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
-            Try
-                connect()
-                Dim comm As New OleDbCommand("delete from Inv_Coming where trn=?", conn)
-                comm.Parameters.AddWithValue("?", trn)
-                comm.ExecuteNonQuery()
-                warning("تم حذف سطر من سند الادخال رقم " & TextBox1.Text, msgtype.warning_, "", False, 6, "نافذة سند الادخال")
-                conn.Close()
-                fillgrid()
-                frmmain.refreshbar()
-            Catch ex As OleDbException
-                MessageBox.Show(ex.Message)
-            End Try
+        If deleteline("Inv_Coming", trn, "تم حذف سطر من سند الادخال رقم " & TextBox1.Text, "نافذة سند الادخال") Then
+            fillgrid()
+            frmmain.refreshbar()
         End If
     End Sub
 
@@ -156,96 +75,28 @@ Public Class frmincoming
     ''' <summary>Lists the lines of the voucher whose number is in TextBox1.</summary>
     Sub fillgrid()
         trn = 0
-        Try
-            connect()
-            ' The bracketed aliases become the grid's column headers; trn stays first, the line is
-            ' picked by it.
-            Dim comm As New OleDbCommand("select trn as [م],item_name as [الصنف],i_type as [المجموعة],unitt as [الوحدة],quant as [الكمية],Inv_name as [المخزن],Sup_name as [المورد],In_date as [التاريخ],lbo_num as [رقم الفاتورة],Descr as [ملاحظات] from Inv_Coming where In_id=? order by trn", conn)
-            comm.Parameters.AddWithValue("?", Trim(TextBox1.Text))
-            Dim da As New OleDbDataAdapter
-            da.SelectCommand = comm
-            dslines.Clear()
-            da.Fill(dslines, "lines")
-            DataGridView1.DataSource = dslines.Tables("lines")
-            conn.Close()
-        Catch ex As OleDbException
-            MessageBox.Show(ex.Message)
-        End Try
+        ' The bracketed aliases become the grid's column headers; trn stays first, the line is
+        ' picked by it.
+        showtable(dslines, "lines", DataGridView1, "select trn as [م],item_name as [الصنف],i_type as [المجموعة],unitt as [الوحدة],quant as [الكمية],Inv_name as [المخزن],Sup_name as [المورد],In_date as [التاريخ],lbo_num as [رقم الفاتورة],Descr as [ملاحظات] from Inv_Coming where In_id=? order by trn", Trim(TextBox1.Text))
     End Sub
 
     ''' <summary>Picking a line in the grid loads it into the fields for edit or delete.</summary>
     Private Sub DataGridView1_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellClick
-        If e.RowIndex < 0 Then Exit Sub
-        Try
-            connect()
-            Dim comm As New OleDbCommand("select * from Inv_Coming where trn=?", conn)
-            comm.Parameters.AddWithValue("?", DataGridView1.Rows(e.RowIndex).Cells(0).Value)
-            Dim dr As OleDbDataReader = comm.ExecuteReader
-            If dr.HasRows Then
-                dr.Read()
-                TextBox1.Text = dr.GetValue(0) & ""
-                If IsDate(dr.GetValue(1)) Then DateTimePicker1.Value = CDate(dr.GetValue(1))
-                TextBox4.Text = dr.GetValue(2) & ""
-                ComboBox1.SelectedValue = dr.GetValue(3) & ""
-                ComboBox2.SelectedValue = dr.GetValue(5) & ""
-                ComboBox3.SelectedValue = dr.GetValue(6) & ""
-                ComboBox4.SelectedValue = dr.GetValue(8) & ""
-                TextBox2.Text = dr.GetValue(9) & ""
-                TextBox3.Text = dr.GetValue(10) & ""
-                ComboBox5.SelectedValue = dr.GetValue(12) & ""
-                trn = dr.GetValue(11)
-            End If
-            conn.Close()
-        Catch ex As OleDbException
-            MessageBox.Show(ex.Message)
-        End Try
+        readline("Inv_Coming", DataGridView1, e.RowIndex, AddressOf showline)
     End Sub
 
-#Region "window"
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        Me.Visible = False
+    Sub showline(ByVal dr As OleDbDataReader)
+        TextBox1.Text = dr.GetValue(0) & ""
+        If IsDate(dr.GetValue(1)) Then DateTimePicker1.Value = CDate(dr.GetValue(1))
+        TextBox4.Text = dr.GetValue(2) & ""
+        ComboBox1.SelectedValue = dr.GetValue(3) & ""
+        ComboBox2.SelectedValue = dr.GetValue(5) & ""
+        ComboBox3.SelectedValue = dr.GetValue(6) & ""
+        ComboBox4.SelectedValue = dr.GetValue(8) & ""
+        TextBox2.Text = dr.GetValue(9) & ""
+        TextBox3.Text = dr.GetValue(10) & ""
+        ComboBox5.SelectedValue = dr.GetValue(12) & ""
+        trn = dr.GetValue(11)
     End Sub
-
-    Private Sub Button2_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button2.MouseDown
-        mov = True
-    End Sub
-
-    Private Sub Button2_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button2.MouseMove
-        If mov = True Then
-            Me.Bounds = New Rectangle(Me.Left, Me.Top, Cursor.Position.X - Me.Left, Cursor.Position.Y - Me.Top)
-            Me.Refresh()
-        End If
-    End Sub
-
-    Private Sub Button2_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button2.MouseUp
-        mov = False
-    End Sub
-
-    Private Sub Panel1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Panel1.DoubleClick
-        Me.Bounds = New Rectangle(0, frmmain.Panel3.Height + frmmain.Panel3.Top + 2, 640, 480)
-        Me.BringToFront()
-    End Sub
-
-    Private Sub Panel1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Panel1.MouseDown
-        mov = True
-        Me.BringToFront()
-        x = e.X
-        y = e.Y
-    End Sub
-
-    Private Sub Panel1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Panel1.MouseMove
-        If mov = True Then
-            Me.Location = New Point(Cursor.Position.X - x - frmmain.Left, Cursor.Position.Y - y - frmmain.Top)
-        End If
-    End Sub
-
-    Private Sub Panel1_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Panel1.MouseUp
-        mov = False
-    End Sub
-
-    Private Sub Panel1_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Panel1.Paint
-        e.Graphics.DrawString(Me.Text, Me.Font, Brushes.White, 10, Panel1.Height \ 4)
-    End Sub
-#End Region
 End Class
 End Namespace

@@ -1,11 +1,13 @@
-Imports System.Data.OleDb
 Namespace Inventory
 Public Class frminventory
-    Dim mov As Boolean = False
-    Dim x, y As Integer
     Dim dset As New DataSet
     ' Inv_id of the row picked in the grid; "" while none is picked.
     Dim key As String = ""
+
+    Public Sub New()
+        InitializeComponent()
+        titlebar(Me, Panel1, btnclose, btnsize, False)
+    End Sub
 
 #Region "Inventory"
     Private Sub frminventory_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
@@ -19,18 +21,7 @@ Public Class frminventory
     End Sub
 
     Sub fillgrid()
-        Try
-            connect()
-            Dim comm As New OleDbCommand("select Inv_id as [كود],name as [الاسم],Address as [العنوان],Tel as [الهاتف],Descr as [ملاحظات],Dateenterd as [تاريخ الاضافة] from Inventory order by name", conn)
-            Dim da As New OleDbDataAdapter
-            da.SelectCommand = comm
-            dset.Clear()
-            da.Fill(dset, "Inventory")
-            conn.Close()
-            DataGridView1.DataSource = dset.Tables("Inventory")
-        Catch ex As OleDbException
-            MessageBox.Show(ex.Message)
-        End Try
+        showtable(dset, "Inventory", DataGridView1, "select Inv_id as [كود],name as [الاسم],Address as [العنوان],Tel as [الهاتف],Descr as [ملاحظات],Dateenterd as [تاريخ الاضافة] from Inventory order by name")
     End Sub
 
     Sub clearall()
@@ -42,48 +33,22 @@ Public Class frminventory
         key = ""
     End Sub
 
+    ''' <summary>The fields' values in the order of the columns that insert and update name, then last.</summary>
+    Function values(ByVal last As Object) As Object()
+        Return New Object() {Trim(TextBox1.Text), Trim(TextBox2.Text), Trim(TextBox3.Text), Trim(TextBox4.Text), Trim(TextBox5.Text), last}
+    End Function
+
     Function checkempty() As Boolean
-        If Trim(TextBox1.Text) = "" Then
-            MessageBox.Show("الرجاء ادخال كود المخزن", "كود المخزن", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            TextBox1.Focus()
-            Return False
-        End If
-        If Trim(TextBox2.Text) = "" Then
-            MessageBox.Show("الرجاء ادخال اسم المخزن", "اسم المخزن", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            TextBox2.Focus()
-            Return False
-        End If
-        Return True
+        Return need(Trim(TextBox1.Text) <> "", TextBox1, "الرجاء ادخال كود المخزن", "كود المخزن") AndAlso need(Trim(TextBox2.Text) <> "", TextBox2, "الرجاء ادخال اسم المخزن", "اسم المخزن")
     End Function
 
     Function checkpicked() As Boolean
-        If key = "" Then
-            MessageBox.Show("الرجاء اختيار المخزن من الجدول", "المخازن", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            Return False
-        End If
-        Return True
+        Return need(key <> "", Nothing, "الرجاء اختيار المخزن من الجدول", "المخازن")
     End Function
 
     ' False when another row already has this code.
     Function checkthere() As Boolean
-        Try
-            connect()
-            Dim comm As New OleDbCommand("select * from Inventory where Inv_id=? and Inv_id<>?", conn)
-            comm.Parameters.AddWithValue("?", Trim(TextBox1.Text))
-            comm.Parameters.AddWithValue("?", key)
-            Dim drr As OleDbDataReader = comm.ExecuteReader
-            Dim there As Boolean = drr.HasRows
-            conn.Close()
-            If there Then
-                MessageBox.Show("هذا المخزن موجود فعليا", "كود موجود", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                TextBox1.Focus()
-                Return False
-            End If
-            Return True
-        Catch ex As OleDbException
-            MessageBox.Show(ex.Message)
-            Return False
-        End Try
+        Return isfree(TextBox1, "هذا المخزن موجود فعليا", "كود موجود", "select * from Inventory where Inv_id=? and Inv_id<>?", Trim(TextBox1.Text), key)
     End Function
 
     Private Sub DataGridView1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGridView1.DoubleClick
@@ -99,111 +64,24 @@ Public Class frminventory
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         key = ""
-        If checkempty() AndAlso checkthere() Then
-            Try
-                connect()
-                Dim comm As New OleDbCommand("insert into Inventory (Inv_id,name,Address,Tel,Descr,Dateenterd) values(?,?,?,?,?,?)", conn)
-                comm.Parameters.AddWithValue("?", Trim(TextBox1.Text))
-                comm.Parameters.AddWithValue("?", Trim(TextBox2.Text))
-                comm.Parameters.AddWithValue("?", Trim(TextBox3.Text))
-                comm.Parameters.AddWithValue("?", Trim(TextBox4.Text))
-                comm.Parameters.AddWithValue("?", Trim(TextBox5.Text))
-                comm.Parameters.AddWithValue("?", Now.Date)
-                comm.ExecuteNonQuery()
-                warning("تم اضافة المخزن بنجاح باسم " & TextBox2.Text, msgtype.iformation_, "", False, 9, "فورم المخازن")
-                conn.Close()
-                clearall()
-                fillgrid()
-            Catch ex As OleDbException
-                MessageBox.Show(ex.Message)
-            End Try
+        If checkempty() AndAlso checkthere() AndAlso writerow("تم اضافة المخزن بنجاح باسم " & TextBox2.Text, msgtype.iformation_, 9, "فورم المخازن", "insert into Inventory (Inv_id,name,Address,Tel,Descr,Dateenterd) values(?,?,?,?,?,?)", values(Now.Date)) Then
+            clearall()
+            fillgrid()
         End If
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
-        If checkpicked() AndAlso checkempty() AndAlso checkthere() Then
-            Try
-                connect()
-                Dim comm As New OleDbCommand("update Inventory set Inv_id=?,name=?,Address=?,Tel=?,Descr=? where Inv_id=?", conn)
-                comm.Parameters.AddWithValue("?", Trim(TextBox1.Text))
-                comm.Parameters.AddWithValue("?", Trim(TextBox2.Text))
-                comm.Parameters.AddWithValue("?", Trim(TextBox3.Text))
-                comm.Parameters.AddWithValue("?", Trim(TextBox4.Text))
-                comm.Parameters.AddWithValue("?", Trim(TextBox5.Text))
-                comm.Parameters.AddWithValue("?", key)
-                comm.ExecuteNonQuery()
-                warning("تم تعديل المخزن بنجاح باسم " & TextBox2.Text, msgtype.iformation_, "", False, 10, "فورم المخازن")
-                conn.Close()
-                clearall()
-                fillgrid()
-            Catch ex As OleDbException
-                MessageBox.Show(ex.Message)
-            End Try
+        If checkpicked() AndAlso checkempty() AndAlso checkthere() AndAlso writerow("تم تعديل المخزن بنجاح باسم " & TextBox2.Text, msgtype.iformation_, 10, "فورم المخازن", "update Inventory set Inv_id=?,name=?,Address=?,Tel=?,Descr=? where Inv_id=?", values(key)) Then
+            clearall()
+            fillgrid()
         End If
     End Sub
 
     Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
-        If Not checkpicked() Then Exit Sub
-        If MessageBox.Show("هل انت متاكد من حذف هذا المخزن", "حذف", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
-            Try
-                connect()
-                Dim comm As New OleDbCommand("delete from Inventory where Inv_id=?", conn)
-                comm.Parameters.AddWithValue("?", key)
-                comm.ExecuteNonQuery()
-                warning("تم حذف المخزن بنجاح باسم " & TextBox2.Text, msgtype.warning_, "", False, 6, "فورم المخازن")
-                conn.Close()
-                clearall()
-                fillgrid()
-            Catch ex As OleDbException
-                MessageBox.Show(ex.Message)
-            End Try
+        If checkpicked() AndAlso deleterow("هل انت متاكد من حذف هذا المخزن", "تم حذف المخزن بنجاح باسم " & TextBox2.Text, "فورم المخازن", "delete from Inventory where Inv_id=?", key) Then
+            clearall()
+            fillgrid()
         End If
-    End Sub
-#End Region
-
-#Region "title bar"
-    Private Sub btnclose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnclose.Click
-        Me.Visible = False
-    End Sub
-
-    Private Sub btnsize_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnsize.MouseDown
-        mov = True
-    End Sub
-
-    Private Sub btnsize_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnsize.MouseMove
-        If mov = True Then
-            Me.Bounds = New Rectangle(Me.Left, Me.Top, Cursor.Position.X - frmmain.Left - Me.Left, Cursor.Position.Y - frmmain.Top - Me.Top)
-            Me.Refresh()
-        End If
-    End Sub
-
-    Private Sub btnsize_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnsize.MouseUp
-        mov = False
-    End Sub
-
-    Private Sub Panel1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Panel1.DoubleClick
-        Me.Location = New Point((frmmain.Width \ 2) - (Me.Width \ 2), (frmmain.Height \ 2) - (Me.Height \ 2))
-    End Sub
-
-    Private Sub Panel1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Panel1.MouseDown
-        mov = True
-        Me.BringToFront()
-        x = e.X
-        y = e.Y
-    End Sub
-
-    Private Sub Panel1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Panel1.MouseMove
-        If mov = True Then
-            Me.Location = New Point(Cursor.Position.X - x - frmmain.Left, Cursor.Position.Y - y - frmmain.Top)
-        End If
-    End Sub
-
-    Private Sub Panel1_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Panel1.MouseUp
-        mov = False
-    End Sub
-
-    Private Sub Panel1_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Panel1.Paint
-        e.Graphics.DrawString(Me.Text, Me.Font, Brushes.White, 10, Panel1.Height \ 4)
     End Sub
 #End Region
 End Class
