@@ -212,6 +212,72 @@ Public Module childcode
             MessageBox.Show(ex.Message)
         End Try
     End Sub
+    ''' <summary>
+    ''' Adds the values of an outgoing or damaged-goods line (Inv_Going, inv_bad) in the order of the
+    ''' columns their insert and update name.
+    ''' </summary>
+    Public Sub outvalues(ByVal comm As OleDbCommand, ByVal no As TextBox, ByVal day As DateTimePicker, ByVal party As ComboBox, ByVal store As ComboBox, ByVal item As ComboBox, ByVal grp As ComboBox, ByVal unit As ComboBox, ByVal quant As TextBox, ByVal descr As TextBox)
+        comm.Parameters.AddWithValue("?", Trim(no.Text))
+        comm.Parameters.AddWithValue("?", Format(day.Value, "yyyy-MM-dd"))
+        comm.Parameters.AddWithValue("?", party.SelectedValue & "")
+        comm.Parameters.AddWithValue("?", party.Text)
+        comm.Parameters.AddWithValue("?", item.SelectedValue & "")
+        comm.Parameters.AddWithValue("?", item.Text)
+        comm.Parameters.AddWithValue("?", grp.Text)
+        comm.Parameters.AddWithValue("?", CInt(quant.Text))
+        comm.Parameters.AddWithValue("?", descr.Text)
+        comm.Parameters.AddWithValue("?", store.SelectedValue & "")
+        comm.Parameters.AddWithValue("?", store.Text)
+        comm.Parameters.AddWithValue("?", unit.Text)
+    End Sub
+
+    ''' <summary>Shows line dr of Inv_Going or inv_bad in the fields outvalues reads; gives its trn.</summary>
+    Public Function showout(ByVal dr As OleDbDataReader, ByVal no As TextBox, ByVal day As DateTimePicker, ByVal party As ComboBox, ByVal store As ComboBox, ByVal item As ComboBox, ByVal grp As ComboBox, ByVal unit As ComboBox, ByVal quant As TextBox, ByVal descr As TextBox) As Integer
+        no.Text = dr.GetValue(0) & ""
+        If IsDate(dr.GetValue(1)) Then day.Value = CDate(dr.GetValue(1))
+        party.SelectedValue = dr.GetValue(2) & ""
+        item.SelectedValue = dr.GetValue(4) & ""
+        grp.SelectedValue = dr.GetValue(6) & ""
+        quant.Text = dr.GetValue(7) & ""
+        descr.Text = dr.GetValue(8) & ""
+        store.SelectedValue = dr.GetValue(9) & ""
+        unit.SelectedValue = dr.GetValue(12) & ""
+        Return dr.GetValue(11)
+    End Function
+
+    ''' <summary>
+    ''' Adds the values of an incoming or returns line (Inv_Coming, Inv_Return) in the order of the
+    ''' columns their insert and update name.
+    ''' </summary>
+    Public Sub invalues(ByVal comm As OleDbCommand, ByVal no As TextBox, ByVal day As DateTimePicker, ByVal lbo As TextBox, ByVal party As ComboBox, ByVal store As ComboBox, ByVal item As ComboBox, ByVal grp As ComboBox, ByVal unit As ComboBox, ByVal quant As TextBox, ByVal descr As TextBox)
+        comm.Parameters.AddWithValue("?", Trim(no.Text))
+        comm.Parameters.AddWithValue("?", Format(day.Value, "yyyy-MM-dd"))
+        comm.Parameters.AddWithValue("?", Trim(lbo.Text))
+        comm.Parameters.AddWithValue("?", party.SelectedValue & "")
+        comm.Parameters.AddWithValue("?", party.Text)
+        comm.Parameters.AddWithValue("?", store.Text)
+        comm.Parameters.AddWithValue("?", item.SelectedValue & "")
+        comm.Parameters.AddWithValue("?", item.Text)
+        comm.Parameters.AddWithValue("?", grp.Text)
+        comm.Parameters.AddWithValue("?", CInt(quant.Text))
+        comm.Parameters.AddWithValue("?", descr.Text)
+        comm.Parameters.AddWithValue("?", unit.Text)
+    End Sub
+
+    ''' <summary>Shows line dr of Inv_Coming or Inv_Return in the fields invalues reads; gives its trn.</summary>
+    Public Function showin(ByVal dr As OleDbDataReader, ByVal no As TextBox, ByVal day As DateTimePicker, ByVal lbo As TextBox, ByVal party As ComboBox, ByVal store As ComboBox, ByVal item As ComboBox, ByVal grp As ComboBox, ByVal unit As ComboBox, ByVal quant As TextBox, ByVal descr As TextBox) As Integer
+        no.Text = dr.GetValue(0) & ""
+        If IsDate(dr.GetValue(1)) Then day.Value = CDate(dr.GetValue(1))
+        lbo.Text = dr.GetValue(2) & ""
+        party.SelectedValue = dr.GetValue(3) & ""
+        store.SelectedValue = dr.GetValue(5) & ""
+        item.SelectedValue = dr.GetValue(6) & ""
+        grp.SelectedValue = dr.GetValue(8) & ""
+        quant.Text = dr.GetValue(9) & ""
+        descr.Text = dr.GetValue(10) & ""
+        unit.SelectedValue = dr.GetValue(12) & ""
+        Return dr.GetValue(11)
+    End Function
 #End Region
 End Module
 End Namespace

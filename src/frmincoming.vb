@@ -31,18 +31,7 @@ Public Class frmincoming
 
     ''' <summary>Adds the line's values in the order of the columns that insert and update name.</summary>
     Sub addvalues(ByVal comm As OleDbCommand)
-        comm.Parameters.AddWithValue("?", Trim(TextBox1.Text))
-        comm.Parameters.AddWithValue("?", Format(DateTimePicker1.Value, "yyyy-MM-dd"))
-        comm.Parameters.AddWithValue("?", Trim(TextBox4.Text))
-        comm.Parameters.AddWithValue("?", ComboBox1.SelectedValue & "")
-        comm.Parameters.AddWithValue("?", ComboBox1.Text)
-        comm.Parameters.AddWithValue("?", ComboBox2.Text)
-        comm.Parameters.AddWithValue("?", ComboBox3.SelectedValue & "")
-        comm.Parameters.AddWithValue("?", ComboBox3.Text)
-        comm.Parameters.AddWithValue("?", ComboBox4.Text)
-        comm.Parameters.AddWithValue("?", CInt(TextBox2.Text))
-        comm.Parameters.AddWithValue("?", TextBox3.Text)
-        comm.Parameters.AddWithValue("?", ComboBox5.Text)
+        invalues(comm, TextBox1, DateTimePicker1, TextBox4, ComboBox1, ComboBox2, ComboBox3, ComboBox4, ComboBox5, TextBox2, TextBox3)
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
@@ -86,17 +75,7 @@ Public Class frmincoming
     End Sub
 
     Sub showline(ByVal dr As OleDbDataReader)
-        TextBox1.Text = dr.GetValue(0) & ""
-        If IsDate(dr.GetValue(1)) Then DateTimePicker1.Value = CDate(dr.GetValue(1))
-        TextBox4.Text = dr.GetValue(2) & ""
-        ComboBox1.SelectedValue = dr.GetValue(3) & ""
-        ComboBox2.SelectedValue = dr.GetValue(5) & ""
-        ComboBox3.SelectedValue = dr.GetValue(6) & ""
-        ComboBox4.SelectedValue = dr.GetValue(8) & ""
-        TextBox2.Text = dr.GetValue(9) & ""
-        TextBox3.Text = dr.GetValue(10) & ""
-        ComboBox5.SelectedValue = dr.GetValue(12) & ""
-        trn = dr.GetValue(11)
+        trn = showin(dr, TextBox1, DateTimePicker1, TextBox4, ComboBox1, ComboBox2, ComboBox3, ComboBox4, ComboBox5, TextBox2, TextBox3)
     End Sub
 End Class
 End Namespace

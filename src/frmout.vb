@@ -26,18 +26,7 @@ Public Class frmout
 
     ''' <summary>Adds the line's values in the order of the columns that insert and update name.</summary>
     Sub addvalues(ByVal comm As OleDbCommand)
-        comm.Parameters.AddWithValue("?", Trim(TextBox1.Text))
-        comm.Parameters.AddWithValue("?", Format(DateTimePicker1.Value, "yyyy-MM-dd"))
-        comm.Parameters.AddWithValue("?", ComboBox1.SelectedValue & "")
-        comm.Parameters.AddWithValue("?", ComboBox1.Text)
-        comm.Parameters.AddWithValue("?", ComboBox3.SelectedValue & "")
-        comm.Parameters.AddWithValue("?", ComboBox3.Text)
-        comm.Parameters.AddWithValue("?", ComboBox4.Text)
-        comm.Parameters.AddWithValue("?", CInt(TextBox2.Text))
-        comm.Parameters.AddWithValue("?", TextBox3.Text)
-        comm.Parameters.AddWithValue("?", ComboBox2.SelectedValue & "")
-        comm.Parameters.AddWithValue("?", ComboBox2.Text)
-        comm.Parameters.AddWithValue("?", ComboBox5.Text)
+        outvalues(comm, TextBox1, DateTimePicker1, ComboBox1, ComboBox2, ComboBox3, ComboBox4, ComboBox5, TextBox2, TextBox3)
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
@@ -87,16 +76,7 @@ Public Class frmout
     End Sub
 
     Sub showline(ByVal dr As OleDbDataReader)
-        TextBox1.Text = dr.GetValue(0) & ""
-        If IsDate(dr.GetValue(1)) Then DateTimePicker1.Value = CDate(dr.GetValue(1))
-        ComboBox1.SelectedValue = dr.GetValue(2) & ""
-        ComboBox3.SelectedValue = dr.GetValue(4) & ""
-        ComboBox4.SelectedValue = dr.GetValue(6) & ""
-        TextBox2.Text = dr.GetValue(7) & ""
-        TextBox3.Text = dr.GetValue(8) & ""
-        ComboBox2.SelectedValue = dr.GetValue(9) & ""
-        ComboBox5.SelectedValue = dr.GetValue(12) & ""
-        trn = dr.GetValue(11)
+        trn = showout(dr, TextBox1, DateTimePicker1, ComboBox1, ComboBox2, ComboBox3, ComboBox4, ComboBox5, TextBox2, TextBox3)
     End Sub
 End Class
 End Namespace
