@@ -11,9 +11,11 @@ Public Module childcode
     ''' Makes bar, closer and sizer the title bar of f: dragging bar moves f, dragging sizer resizes
     ''' it, closer hides it, a double click on bar puts it back, and bar shows f's title. A voucher
     ''' window goes back to the top left at 640x480 and sizes to the cursor's screen position; the
-    ''' others go back to the middle and size to its position in the main window.
+    ''' others go back to the middle and size to its position in the main window. A report window
+    ''' (first, its first size, given; voucher True) fills the area below the toolbar instead, or
+    ''' goes back to first when it already does.
     ''' </summary>
-    Public Sub titlebar(ByVal f As Form, ByVal bar As Panel, ByVal closer As Button, ByVal sizer As Button, ByVal voucher As Boolean)
+    Public Sub titlebar(ByVal f As Form, ByVal bar As Panel, ByVal closer As Button, ByVal sizer As Button, ByVal voucher As Boolean, Optional ByVal first As Size = Nothing)
         Dim mov As Boolean = False
         Dim x, y As Integer
         AddHandler closer.Click, Sub(s, e) f.Visible = False
@@ -29,7 +31,11 @@ Public Module childcode
                                     End Sub
         AddHandler sizer.MouseUp, Sub(s, e) mov = False
         AddHandler bar.DoubleClick, Sub(s, e)
-                                        If voucher Then
+                                        If Not first.IsEmpty Then
+                                            Dim full As New Rectangle(0, frmmain.Panel3.Height + frmmain.Panel3.Top + 2, frmmain.Width, frmmain.Height - (frmmain.Panel3.Height + frmmain.Panel3.Top + 2))
+                                            f.Bounds = If(f.Bounds = full, New Rectangle(New Point(10, full.Top), first), full)
+                                            f.BringToFront()
+                                        ElseIf voucher Then
                                             f.Bounds = New Rectangle(0, frmmain.Panel3.Height + frmmain.Panel3.Top + 2, 640, 480)
                                             f.BringToFront()
                                         Else

@@ -18,8 +18,11 @@ Public Class recactcry
 End Class
 
 Public Class recactiv
-    Private mov As Boolean = False
-    Private x, y As Integer
+    Public Sub New()
+        InitializeComponent()
+        ' Hidden, not closed, by Button1: frmmain shows the same window again from its reports menu.
+        titlebar(Me, Panel1, Button1, Button2, True, New Size(680, 450))
+    End Sub
 
     ''' <summary>
     ''' VisibleChanged fires on hiding as well as on showing; on showing, the filter lists are read
@@ -49,62 +52,6 @@ Public Class recactiv
         sq &= datefilter(cmd, "Out_date", CheckBox1.Checked, DateTimePicker1.Value, DateTimePicker2.Value)
         cmd.CommandText = sq & " order by Rec_name,Out_date,trn"
         showreport(cmd, DataSet41, "recact", New recactcry, CrystalReportViewer1)
-    End Sub
-
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        ' Hidden, not closed: frmmain shows the same window again from its reports menu.
-        Me.Visible = False
-    End Sub
-
-    Private Sub Button2_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button2.MouseDown
-        ' The resize grip and the title bar share mov.
-        mov = True
-    End Sub
-
-    Private Sub Button2_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button2.MouseMove
-        If mov = True Then
-            Me.Bounds = New Rectangle(Me.Left, Me.Top, Cursor.Position.X - Me.Left, Cursor.Position.Y - Me.Top)
-            Me.Refresh()
-        End If
-    End Sub
-
-    Private Sub Button2_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button2.MouseUp
-        mov = False
-    End Sub
-
-    Private Sub Panel1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Panel1.DoubleClick
-        ' Fills the area below the toolbar, or goes back to its first size when it already does.
-        Dim full As New Rectangle(0, frmmain.Panel3.Height + frmmain.Panel3.Top + 2, frmmain.Width, frmmain.Height - (frmmain.Panel3.Height + frmmain.Panel3.Top + 2))
-        If Me.Bounds = full Then
-            Me.Bounds = New Rectangle(10, full.Top, 680, 450)
-        Else
-            Me.Bounds = full
-        End If
-        Me.BringToFront()
-    End Sub
-
-    Private Sub Panel1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Panel1.MouseDown
-        mov = True
-        Me.BringToFront()
-        ' The grab point inside the title bar is kept so the window does not jump its corner under
-        ' the cursor.
-        x = e.X
-        y = e.Y
-    End Sub
-
-    Private Sub Panel1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Panel1.MouseMove
-        If mov = True Then
-            Me.Location = New Point(Cursor.Position.X - x - frmmain.Left, Cursor.Position.Y - y - frmmain.Top)
-        End If
-    End Sub
-
-    Private Sub Panel1_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Panel1.MouseUp
-        mov = False
-    End Sub
-
-    Private Sub Panel1_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Panel1.Paint
-        ' The border is None, so the title is drawn here.
-        e.Graphics.DrawString(Me.Text, Me.Font, Brushes.White, 10, Panel1.Height \ 4)
     End Sub
 End Class
 End Namespace
