@@ -20,8 +20,7 @@ End Class
 Public Class Statistics
     Public Sub New()
         InitializeComponent()
-        ' Hidden, not closed, by Button1: frmmain shows the same window again from its reports menu.
-        titlebar(Me, Panel1, Button1, Button2, True, New Size(560, 420))
+        reportwindow(Me, Panel1, Button1, Button2, New Size(560, 420), AddressOf lists, AddressOf loadreport, Button3)
     End Sub
 
     ''' <summary>The limit each entry of ComboBox1 reports on, in the order of the entries.</summary>
@@ -46,19 +45,9 @@ Public Class Statistics
         loadreport()
     End Sub
 
-    ''' <summary>
-    ''' VisibleChanged fires on hiding as well as on showing; on showing, the filter lists are read
-    ''' again, and the report is shown with the filters as they stand.
-    ''' </summary>
-    Private Sub Statistics_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
-        If Me.Visible = False Then Exit Sub
+    Private Sub lists()
         If ComboBox1.SelectedIndex < 0 Then ComboBox1.SelectedIndex = 0
         fillcombo(ComboBox2, "select distinct Inv_id from items order by Inv_id")
-        loadreport()
-    End Sub
-
-    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
-        loadreport()
     End Sub
 
     ''' <summary>

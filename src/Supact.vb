@@ -20,23 +20,12 @@ End Class
 Public Class Supact
     Public Sub New()
         InitializeComponent()
-        ' Hidden, not closed, by Button1: frmmain shows the same window again from its reports menu.
-        titlebar(Me, Panel1, Button1, Button2, True, New Size(680, 450))
+        reportwindow(Me, Panel1, Button1, Button2, New Size(680, 450), AddressOf lists, AddressOf loadreport, Button3)
     End Sub
 
-    ''' <summary>
-    ''' VisibleChanged fires on hiding as well as on showing; on showing, the filter lists are read
-    ''' again, and the report is shown with the filters as they stand.
-    ''' </summary>
-    Private Sub Supact_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
-        If Me.Visible = False Then Exit Sub
+    Private Sub lists()
         fillcombo(ComboBox1, "select distinct Sup_name from Inv_Coming order by Sup_name")
         fillcombo(ComboBox2, "select distinct Inv_name from Inv_Coming order by Inv_name")
-        loadreport()
-    End Sub
-
-    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
-        loadreport()
     End Sub
 
     ''' <summary>
@@ -44,13 +33,7 @@ Public Class Supact
     ''' empty), into DataSet41.supact through supactcry.
     ''' </summary>
     Private Sub loadreport()
-        connect()
-        Dim cmd As New OleDbCommand("", conn)
-        Dim sq As String = "select In_id,In_date,Sup_name,Inv_name,item_id,item_name,quant,trn,Descr as remar from Inv_Coming where 1=1"
-        sq &= filter(cmd, "Sup_name", ComboBox1.Text)
-        sq &= filter(cmd, "Inv_name", ComboBox2.Text)
-        sq &= datefilter(cmd, "In_date", CheckBox1.Checked, DateTimePicker1.Value, DateTimePicker2.Value)
-        cmd.CommandText = sq & " order by Sup_name,In_date,trn"
+        Dim cmd As OleDbCommand = reportcommand("select In_id,In_date,Sup_name,Inv_name,item_id,item_name,quant,trn,Descr as remar from Inv_Coming where 1=1", {"Sup_name", "Inv_name"}, {ComboBox1, ComboBox2}, "Sup_name,In_date,trn", "In_date", CheckBox1, DateTimePicker1, DateTimePicker2)
         showreport(cmd, DataSet41, "supact", New supactcry, CrystalReportViewer1)
     End Sub
 End Class

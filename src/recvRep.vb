@@ -2,16 +2,10 @@ Namespace Inventory
 Public Class recvRep
     Public Sub New()
         InitializeComponent()
-        ' Hidden, not closed, by Button1: frmmain shows the same window again from its reports menu.
-        titlebar(Me, Panel1, Button1, Button2, True, New Size(380, 85))
+        reportwindow(Me, Panel1, Button1, Button2, New Size(380, 85), AddressOf lists)
     End Sub
 
-    ''' <summary>
-    ''' VisibleChanged fires on hiding as well as on showing; on showing, the filter lists are read
-    ''' again.
-    ''' </summary>
-    Private Sub recvRep_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
-        If Me.Visible = False Then Exit Sub
+    Private Sub lists()
         fillcombo(ComboBox1, "select name from Recivers order by name")
     End Sub
 

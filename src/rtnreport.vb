@@ -20,23 +20,12 @@ End Class
 Public Class rtnreport
     Public Sub New()
         InitializeComponent()
-        ' Hidden, not closed, by Button1: frmmain shows the same window again from its reports menu.
-        titlebar(Me, Panel1, Button1, Button2, True, New Size(680, 450))
+        reportwindow(Me, Panel1, Button1, Button2, New Size(680, 450), AddressOf lists, AddressOf loadreport, Button3)
     End Sub
 
-    ''' <summary>
-    ''' VisibleChanged fires on hiding as well as on showing; on showing, the filter lists are read
-    ''' again, and the report is shown with the filters as they stand.
-    ''' </summary>
-    Private Sub rtnreport_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
-        If Me.Visible = False Then Exit Sub
+    Private Sub lists()
         fillcombo(ComboBox1, "select distinct In_id from Inv_Return order by In_id")
         fillcombo(ComboBox2, "select distinct Sup_name from Inv_Return order by Sup_name")
-        loadreport()
-    End Sub
-
-    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
-        loadreport()
     End Sub
 
     ''' <summary>
@@ -44,13 +33,7 @@ Public Class rtnreport
     ''' item's price, into DataSet11.rtnsandrep through rtncry.
     ''' </summary>
     Private Sub loadreport()
-        connect()
-        Dim cmd As New OleDbCommand("", conn)
-        Dim sq As String = "select a.In_id as SandNum,a.lbo_num as Grn,a.In_date as InDate,a.Sup_name as SuppName,a.Inv_name as InvName,a.item_name as SubName,a.item_id as SubCode,a.i_type as Qlty,a.quant as Quan,a.Descr as Sdesc,a.trn as Trn,b.Price as Price from Inv_Return a left join items b on a.item_id=b.item_id where 1=1"
-        sq &= filter(cmd, "a.In_id", ComboBox1.Text)
-        sq &= filter(cmd, "a.Sup_name", ComboBox2.Text)
-        sq &= datefilter(cmd, "a.In_date", CheckBox1.Checked, DateTimePicker1.Value, DateTimePicker2.Value)
-        cmd.CommandText = sq & " order by a.In_id,a.trn"
+        Dim cmd As OleDbCommand = reportcommand("select a.In_id as SandNum,a.lbo_num as Grn,a.In_date as InDate,a.Sup_name as SuppName,a.Inv_name as InvName,a.item_name as SubName,a.item_id as SubCode,a.i_type as Qlty,a.quant as Quan,a.Descr as Sdesc,a.trn as Trn,b.Price as Price from Inv_Return a left join items b on a.item_id=b.item_id where 1=1", {"a.In_id", "a.Sup_name"}, {ComboBox1, ComboBox2}, "a.In_id,a.trn", "a.In_date", CheckBox1, DateTimePicker1, DateTimePicker2)
         showreport(cmd, DataSet11, "rtnsandrep", New rtncry, CrystalReportViewer1)
     End Sub
 End Class
