@@ -15,8 +15,8 @@ namespace Inventory
 		private Dictionary<int,ItemGroup> itemGroupMap = new Dictionary<int, ItemGroup>();
 		private ObservableCollection<ItemGroupModel> groups;
 		/// <summary>
-		/// This stays -1 until a row is tapped. Every handler that reads itemGroupMap with it
-		/// assumes a row was tapped first.
+		/// This stays -1 until a row is tapped. Every handler that reads itemGroupMap with it, but
+		/// add-above (the toolbar's New Category), assumes a row was tapped first.
 		/// </summary>
 		private int selectedGroupId = -1;
         private List<ItemGroup> rootGroups;
@@ -26,6 +26,7 @@ namespace Inventory
         public CategoryEditorPage()
         {
             InitializeComponent();
+            listView.ItemTemplate = CreateCategoryTemplate();
             MessagingCenter.Subscribe<InventoryChangeMessage>(this, "InventoryChangeMessage", (message) =>
             {
                 Debug.WriteLine("CacheCategoryPage received InventoryChangeMessage");
@@ -364,7 +365,9 @@ namespace Inventory
 
 		private void OnOkAddAboveClicked()
 		{
-			ItemGroup itemGroup = itemGroupMap[selectedGroupId];
+			// "New Category" from the toolbar may come with no row selected: the new group goes first.
+			ItemGroup itemGroup;
+			if (!itemGroupMap.TryGetValue(selectedGroupId, out itemGroup)) itemGroup = rootGroups[0];
             List<ItemGroup> parentChildGroups = getParentChildGroups(itemGroup);
             int index = parentChildGroups.IndexOf(itemGroup);
 			ItemGroup newGroup = App.itemGroupDAO.Create(nameEntry.Text);
