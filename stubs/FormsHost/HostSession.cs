@@ -268,6 +268,7 @@ namespace FormsHost
   pick TARGET N|TEXT    choose in a picker
   date TARGET YYYY-MM-DD  set a date picker
   row LIST N|TEXT       tap row N (from 0) of a list
+  row LIST N BUTTON     tap a button inside row N (its text or image name)
   swipe LIST N ACTION   a row's swipe/context action
   tab N|TITLE           switch tab
   back                  the device's back button (closes an open dialog)
@@ -356,6 +357,13 @@ namespace FormsHost
                             : rows.FirstOrDefault(x => string.Equals(x.Text, cmd == "row" ? Rest(2) : words.ElementAtOrDefault(2), StringComparison.OrdinalIgnoreCase))
                               ?? rows.FirstOrDefault(x => x.Text.IndexOf(cmd == "row" ? Rest(2) : words.ElementAtOrDefault(2) ?? "\0", StringComparison.OrdinalIgnoreCase) >= 0);
                     if (row == null) return "no such row: " + Rest(2);
+                    if (cmd == "row" && words.Count > 3 && int.TryParse(words[2], out _) && row.Element is ViewCell rowCell)
+                    {
+                        // A button inside the row (e.g. a move arrow), by its text or image name.
+                        var inner = rowCell.View?.Descendants().OfType<View>().FirstOrDefault(v =>
+                            (v is Button b ? b.Text : v is ImageButton ib ? PageText.Source(ib.Source) : null)?.IndexOf(Rest(3), StringComparison.OrdinalIgnoreCase) >= 0);
+                        return inner == null ? "no such button in the row: " + Rest(3) : Tap(inner, row);
+                    }
                     if (cmd == "row") return Tap(row.Element, row);
                     var action = ((Cell)row.Element).ContextActions.FirstOrDefault(m => string.Equals(m.Text, Rest(3), StringComparison.OrdinalIgnoreCase));
                     if (action == null) return "no such action: " + Rest(3);
