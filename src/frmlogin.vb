@@ -9,7 +9,7 @@ Public Class frmlogin
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         If TextBox1.Text = "" Or TextBox2.Text = "" Then
-            MessageBox.Show("الرجاء ملئ اسم المستخدم و كلمة السر", "ملئ الحقول", MessageBoxButtons.OK, MessageBoxIcon.Hand)
+            Label3.Text = "الرجاء ملئ اسم المستخدم و كلمة السر"
             Exit Sub
         End If
         Try
@@ -29,18 +29,28 @@ Public Class frmlogin
                 Call frmmain.loaddatabase()
                 Call frmmain.refresht()
                 frmmain.Enabled = True
+                enablewindow(frmmain)
                 frmmain.Show()
                 frmmain.BringToFront()
                 Me.Close()
             Else
                 conn.Close()
                 warning(" محاولة فتح البرنامج بأسم  " & TextBox1.Text, msgtype.warning_, "", False, 8, "فورم التسجيل")
-                MessageBox.Show("اسم المستخدم او كلمة السر غير صحيحة", "تسجيل الدخول", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Label3.Text = "اسم المستخدم او كلمة السر غير صحيحة"
                 TextBox2.Text = ""
             End If
         Catch ex As OleDbException
             MessageBox.Show(ex.Message)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Mono leaves a main window that was disabled in its own Load handler deaf to the mouse after
+    ''' it is enabled again, so its window is enabled here directly (no such type elsewhere).
+    ''' </summary>
+    Private Sub enablewindow(ByVal f As Form)
+        Dim x As Type = GetType(Form).Assembly.GetType("System.Windows.Forms.XplatUI")
+        If x IsNot Nothing Then x.GetMethod("EnableWindow", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, New Object() {f.Handle, True})
     End Sub
 
     ''' <summary>Cancel: without a signed-in main window the program ends.</summary>

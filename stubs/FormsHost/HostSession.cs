@@ -62,6 +62,8 @@ namespace FormsHost
             Current?.Dispose();
             Current = this;
             typeof(MessagingCenter).GetMethod("ClearSubscribers", BindingFlags.Static | BindingFlags.NonPublic)?.Invoke(null, null);
+            // Forms keeps its animation clock; a new run starts a new one on its own UI thread.
+            typeof(Ticker).GetField("s_ticker", BindingFlags.Static | BindingFlags.NonPublic)?.SetValue(null, null);
             Device.PlatformServices = new PlatformServices(dataDir);
             Device.Info = new HostDeviceInfo();
             DependencyService.Register<ISystemResourcesProvider, SystemResourcesProvider>();
@@ -213,8 +215,15 @@ namespace FormsHost
 
         string Name(Element e) => items.FirstOrDefault(i => i.Element == e)?.Name ?? e.StyleId ?? e.GetType().Name;
 
-        static void SetFocus(VisualElement v, bool focused) =>
+        VisualElement focusedView;
+
+        /// <summary>Focus as a device moves it: one view at a time has it.</summary>
+        void SetFocus(VisualElement v, bool focused)
+        {
+            if (focused && focusedView != null && focusedView != v) SetFocus(focusedView, false);
+            focusedView = focused ? v : focusedView == v ? null : focusedView;
             ((IElementController)v).SetValueFromRenderer(VisualElement.IsFocusedPropertyKey, focused);
+        }
 
         // ---- the screen -----------------------------------------------------------------------
 
@@ -328,6 +337,7 @@ namespace FormsHost
                 case "cancel": return "no dialog is open";
             }
             if (words.Count < 2) return "what? (help lists the commands)";
+            PageText.Render(App, items);
             var target = Find(words[1], cmd == "row" || cmd == "swipe" ? typeof(ListView) : null, cmd != "tap");
             if (target == null) return "no such element: " + words[1];
             switch (cmd)
@@ -391,9 +401,7 @@ namespace FormsHost
         /// <summary>By number, #name or name, or text shown; elements of the page not shown are found by name for type/pick/date/toggle.</summary>
         ScreenItem Find(string target, Type type, bool hidden)
         {
-            var candidates = items.Where(i => type == null ? i.List == null || i.Kind == "row" : type.IsInstanceOfType(i.Element)).ToList();
-            if (type == typeof(ListView))
-                candidates = items.Where(i => i.List != null).GroupBy(i => i.List).Select(g => new ScreenItem { Element = g.Key, Name = NameOfList(g.Key), Text = "" }).ToList();
+            var candidates = items.Where(i => type == null ? i.Kind != "list" : type.IsInstanceOfType(i.Element)).ToList();
             if (int.TryParse(target, out var n))
                 return type == typeof(ListView) ? candidates.ElementAtOrDefault(n - 1) : items.FirstOrDefault(i => i.Number == n);
             var name = target.TrimStart('#');
@@ -409,12 +417,6 @@ namespace FormsHost
                 if (field?.GetValue(page) is Element e) found = new ScreenItem { Element = e, Name = name };
             }
             return found;
-        }
-
-        string NameOfList(ListView list)
-        {
-            var page = PageText.PageChain(App).LastOrDefault();
-            return page?.GetType().GetFields(BindingFlags.Instance | BindingFlags.Public | BindingFlags.NonPublic).FirstOrDefault(f => f.GetValue(page) == list)?.Name ?? "list";
         }
 
         static bool Enabled(Element e)

@@ -57,7 +57,10 @@ namespace FormsHost
                     sb.Append("tabs: ").Append(string.Join("  ", tabs.Children.Select((c, i) =>
                         (c == tabs.CurrentPage ? "*" : "") + (i + 1) + " " + c.Title))).Append('\n');
                 if (page is NavigationPage nav && nav.StackDepth > 1)
-                    sb.Append("(back: ").Append(nav.Navigation.NavigationStack[nav.StackDepth - 2].Title).Append(")\n");
+                {
+                    var previous = nav.Navigation.NavigationStack[nav.StackDepth - 2];
+                    sb.Append("(back: ").Append(string.IsNullOrEmpty(previous.Title) ? previous.GetType().Name : previous.Title).Append(")\n");
+                }
             }
             foreach (var page in chain) Name(page, names, page);
             var toolbar = chain.AsEnumerable().Reverse().SelectMany(p => p.ToolbarItems).ToList();
@@ -88,7 +91,7 @@ namespace FormsHost
                     text = LabelText(label);
                     if (string.IsNullOrWhiteSpace(text) && !tappable) return;
                     if (tappable) Line(sb, Add(items, e, "label", names, text, true), label.IsEnabled);
-                    else if (!inTapArea) sb.Append("  \"").Append(text).Append("\"\n");
+                    else if (!inTapArea) sb.Append("  \"").Append(text.Replace("\n", "\n   ")).Append("\"\n");
                     return;
                 case Button button:
                     Line(sb, Add(items, e, "button", names, button.Text, true), button.IsEnabled);
@@ -97,10 +100,10 @@ namespace FormsHost
                     Line(sb, Add(items, e, "imagebutton", names, Source(ib.Source), true), ib.IsEnabled);
                     return;
                 case Entry entry:
-                    Line(sb, Add(items, e, "entry", names, entry.Text, true), entry.IsEnabled, entry.IsPassword ? "(password)" : Placeholder(entry.Text, entry.Placeholder));
+                    Line(sb, Add(items, e, "entry", names, entry.Text, true), entry.IsEnabled, (entry.IsPassword ? "(password)" : Placeholder(entry.Text, entry.Placeholder)) + (entry.IsFocused ? " (focused)" : ""));
                     return;
                 case Editor editor:
-                    Line(sb, Add(items, e, "editor", names, editor.Text, true), editor.IsEnabled, Placeholder(editor.Text, editor.Placeholder));
+                    Line(sb, Add(items, e, "editor", names, editor.Text, true), editor.IsEnabled, Placeholder(editor.Text, editor.Placeholder) + (editor.IsFocused ? " (focused)" : ""));
                     return;
                 case SearchBar search:
                     Line(sb, Add(items, e, "search", names, search.Text, true), search.IsEnabled);
@@ -146,20 +149,37 @@ namespace FormsHost
             }
             if (tappable)
             {
-                Line(sb, Add(items, e, "tap-area", names, TextOf(e, " | "), true), ((VisualElement)e).IsEnabled);
+                text = TextOf(e, " | ");
+                if (text.Length == 0 && e.Parent is Grid) text = string.Join(" | ", Covered(e).Select(c => TextOf(c, " | ")).Where(t => t.Length > 0));
+                Line(sb, Add(items, e, "tap-area", names, text, true), ((VisualElement)e).IsEnabled);
                 inTapArea = true;
             }
             IEnumerable<Element> children = ((IElementController)e).LogicalChildren;
+            var covered = new HashSet<Element>();
             if (e is Grid)
+            {
                 children = children.OrderBy(c => c is BindableObject b ? Grid.GetRow(b) : 0).ThenBy(c => c is BindableObject b ? Grid.GetColumn(b) : 0);
+                foreach (var c in children.Where(c => Gestures(c).Any() && TextOf(c, "").Length == 0)) covered.UnionWith(Covered(c));
+            }
             foreach (var child in children.ToList())
-                Walk(child, page, sb, items, names, inTapArea);
+                Walk(child, page, sb, items, names, inTapArea || covered.Contains(child));
+        }
+
+        /// <summary>An empty tappable view laid over grid cells (later children lie on top): the plain views it covers.</summary>
+        static IEnumerable<Element> Covered(Element overlay)
+        {
+            var grid = (Grid)overlay.Parent;
+            int row = Grid.GetRow(overlay), col = Grid.GetColumn(overlay), rows = Grid.GetRowSpan(overlay), cols = Grid.GetColumnSpan(overlay);
+            var siblings = grid.Children.ToList();
+            return siblings.Take(siblings.IndexOf((View)overlay)).Where(c => !Gestures(c).Any() && (c is Label || c is Image || c is Layout)
+                && Grid.GetRow(c) >= row && Grid.GetRow(c) < row + rows && Grid.GetColumn(c) >= col && Grid.GetColumn(c) < col + cols);
         }
 
         static void RenderList(ListView list, Page page, StringBuilder sb, List<ScreenItem> items, Dictionary<object, string> names)
         {
             var templated = ((ITemplatedItemsView<Cell>)list).TemplatedItems;
-            sb.Append("  list").Append(names.TryGetValue(list, out var n) ? " #" + n : "").Append(" (").Append(templated.Count).Append(" rows)\n");
+            var header = Add(items, list, "list", names, "", false);
+            sb.Append("  list").Append(header.Name != null ? " #" + header.Name : "").Append(" (").Append(templated.Count).Append(" rows)\n");
             for (int i = 0; i < templated.Count; i++)
             {
                 var cell = templated[i];
@@ -270,7 +290,7 @@ namespace FormsHost
         static void Line(StringBuilder sb, ScreenItem item, bool enabled, string extra = null)
         {
             sb.Append("  ").Append(item.Kind).Append(' ').Append(Describe(item, enabled));
-            if (extra != null) sb.Append(' ').Append(extra);
+            if (!string.IsNullOrWhiteSpace(extra)) sb.Append(' ').Append(extra.Trim());
             sb.Append('\n');
         }
 
