@@ -173,6 +173,8 @@ namespace Inventory
 				{
 					cache.Name = name;
 					App.cacheDAO.Save(cache, true);
+					// The move arrows find the row in cacheList by its values, so it takes the new name.
+					cacheList[cacheList.FindIndex(x => x.Id == cache.Id)] = cache;
 					subjectCache.Name = name;
 				}
 			}

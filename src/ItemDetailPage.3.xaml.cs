@@ -91,6 +91,8 @@ namespace Inventory
                 }).ToArray();
 
                 this.item.Batches = string.Join(";", batchArray);
+                // The quantity and expiry follow the batches that remain, as on add and edit.
+                this.updateItemModelFromBatches();
 
                 App.itemDAO.Save(this.item);
 
