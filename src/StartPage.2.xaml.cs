@@ -171,7 +171,8 @@ namespace Inventory
                         break;
                 }
 
-                if (itemList.Count > 10) {
+                // MORE shows whenever an item did not fit in the nine rows.
+                if (itemList.Count > 9) {
                     moreExpiringButton.IsVisible = true;
                 } else {
                     moreExpiringButton.IsVisible = false;

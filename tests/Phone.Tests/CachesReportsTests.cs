@@ -202,15 +202,15 @@ namespace Inventory.Tests
         {
             using (var app = Skipped())
             {
-                for (int i = 1; i <= 11; i++) NewItem(app, "Can " + i.ToString("00"), "Canned", quantity: 1, expires: Day(i));
+                for (int i = 1; i <= 10; i++) NewItem(app, "Can " + i.ToString("00"), "Canned", quantity: 1, expires: Day(i));
                 app.Do("tab Reports");
                 app.Do("tab Home");
                 app.Do("tap expiringLabel");
                 app.Do("tap MORE...");
                 Assert.IsType<ReportsPage>(app.Page);
                 var report = app.Screen;
-                Assert.Contains("(11 rows)", report);
-                Assert.Contains("Can 11 | 1 units | (Exp: " + Day(11), report);
+                Assert.Contains("(10 rows)", report);
+                Assert.Contains("Can 10 | 1 units | (Exp: " + Day(10), report);
                 app.AssertNoErrors();
             }
         }
