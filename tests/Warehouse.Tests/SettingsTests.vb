@@ -368,16 +368,21 @@ Public Class SettingsTests
                 Using b As New Bitmap(6, 4)
                     b.Save(pic, Imaging.ImageFormat.Jpeg)
                 End Using
-                ' The file dialog gets the file's path typed into its file name box, then Open.
+                ' The file dialog gets the file's path typed into its file name box, then Open (posted, so
+                ' that this timer goes on ticking), until it closes; a warning of Mono's dialog about a
+                ' missing start folder (a fresh machine has no ~/Desktop) gets OK.
                 Dim t As New Timer With {.Interval = 100}
                 AddHandler t.Tick, Sub()
-                                       For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                           If f.Modal AndAlso f.Visible AndAlso f.ActiveControl IsNot Nothing Then
-                                               t.Stop()
-                                               f.ActiveControl.Text = pic
-                                               f.Controls.OfType(Of Button).First(Function(b) b.Text = "Open").PerformClick()
-                                           End If
-                                       Next
+                                       Dim open = Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal AndAlso f.Visible).ToList()
+                                       Dim box = open.FirstOrDefault(Function(f) f.GetType().Name.Contains("MessageBox"))
+                                       Dim dialog = open.FirstOrDefault(Function(f) f.ActiveControl IsNot Nothing)
+                                       If box IsNot Nothing Then
+                                           box.DialogResult = DialogResult.OK
+                                       ElseIf dialog IsNot Nothing Then
+                                           dialog.ActiveControl.Text = pic
+                                           Dim ok = dialog.Controls.OfType(Of Button).First(Function(b) b.Text = "Open")
+                                           dialog.BeginInvoke(New Action(AddressOf ok.PerformClick))
+                                       End If
                                    End Sub
                 t.Start()
                 p.Button10.PerformClick()
