@@ -250,9 +250,10 @@ namespace FormsHost
             var words = Split(command.Trim());
             if (words.Count > 0 && words[0] == "wait")
                 Thread.Sleep(TimeSpan.FromSeconds(double.TryParse(words.ElementAtOrDefault(1), NumberStyles.Float, CultureInfo.InvariantCulture, out var s) ? s : 1));
+            var pool = UiLoop.PoolBusy();
             try { message = Loop.Invoke(() => Execute(command)); }
             catch (Exception e) { message = "error: " + e.Message; }
-            Loop.WaitIdle();
+            Loop.WaitIdle(poolBaseline: pool);
             screen = Loop.Stopped ? "" : Screen();
             return message;
         }

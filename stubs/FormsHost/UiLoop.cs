@@ -104,14 +104,27 @@ namespace FormsHost
 
         public void Invoke(Action action) => Invoke<object>(() => { action(); return null; });
 
-        /// <summary>Waits until no work but ticks has run for quietMs (at most maxMs). True when settled.</summary>
-        public bool WaitIdle(int quietMs = 250, int maxMs = 5000)
+        /// <summary>Thread-pool work running or queued (the app's background loads among it).</summary>
+        public static long PoolBusy()
+        {
+            ThreadPool.GetMaxThreads(out var max, out _);
+            ThreadPool.GetAvailableThreads(out var free, out _);
+            return max - free + ThreadPool.PendingWorkItemCount;
+        }
+
+        /// <summary>
+        /// Waits until no work but ticks has run for quietMs (at most maxMs), and the thread pool is back
+        /// to poolBaseline (work the app started in the background has ended). True when settled.
+        /// </summary>
+        public bool WaitIdle(int quietMs = 250, int maxMs = 5000, long poolBaseline = long.MaxValue)
         {
             var start = clock.ElapsedMilliseconds;
+            long lastPoolWork = 0;
             while (!Stopped)
             {
                 var now = clock.ElapsedMilliseconds;
-                if (Interlocked.CompareExchange(ref pending, 0, 0) == 0 && now - Interlocked.Read(ref lastWork) >= quietMs) return true;
+                if (PoolBusy() > poolBaseline) lastPoolWork = now;
+                if (Interlocked.CompareExchange(ref pending, 0, 0) == 0 && now - Math.Max(Interlocked.Read(ref lastWork), lastPoolWork) >= quietMs) return true;
                 if (now - start >= maxMs) return false;
                 Thread.Sleep(20);
             }
