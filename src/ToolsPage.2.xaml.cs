@@ -555,6 +555,86 @@ See support.helpdesk.example for more information.");
             }
         }
 
+        async void BuyButtonTapped(object sender, EventArgs e) {
+            purchasePopup.IsVisible = false;
+
+            if (DeviceInfo.Platform == DevicePlatform.iOS) {
+                appStoreLabel.Text = "Communicating with App Store...";
+            } else {
+                appStoreLabel.Text = "Communicating with Google Play...";
+            }
+
+            appStoreSpinner.IsEnabled = true;
+            appStorePopup.IsVisible = true;
+
+            if (Connectivity.NetworkAccess == NetworkAccess.Internet) {
+                int result = await StartPage.PurchaseItem("iw20200528");
+
+                if (result == 1) {
+                    Preferences.Set("unlimited-purchased", true);
+
+                    appStoreSpinner.IsEnabled = false;
+                    appStorePopup.IsVisible = false;
+
+                    noticePopup.configure("Thanks for purchasing Inventory Wolf Unlimited!", null, null);
+                    _ = await noticePopup.showModal();
+
+                    if (pendingEnableNotifications) {
+                        pendingEnableNotifications = false;
+                        OnNotificationsToggled(null, null);
+                    }
+
+                    if (pendingEnableSync) {
+                        pendingEnableSync = false;
+                        OnSyncToggled(null, null);
+                    }
+
+                    MessagingCenter.Send(new UnlimitedPurchasedMessage(), "UnlimitedPurchasedMessage");
+                }
+
+                pendingEnableNotifications = false;
+                pendingEnableSync = false;
+
+                if (result == 4) {
+                    string popupMessage = "Could not purchase Unlimited at this time. Try again later.";
+
+                    if (DeviceInfo.Platform == DevicePlatform.iOS) {
+                        popupMessage = popupMessage + "\n\nNote: If your purchase was interrupted by a payment method update, or new Terms and Conditions update, try Restoring your purchase.";
+                    }
+
+                    appStoreSpinner.IsEnabled = false;
+                    appStorePopup.IsVisible = false;
+
+                    noticePopup.configure(popupMessage, null, null);
+                    noticePopup.show();
+                } else if (result == 6) {
+                    appStoreSpinner.IsEnabled = false;
+                    appStorePopup.IsVisible = false;
+
+                    noticePopup.configure("Could not purchase Unlimited at this time. There was a problem with your payment method.", null, null);
+                    noticePopup.show();
+                } else if (result == 3) {
+                    appStoreSpinner.IsEnabled = false;
+                    appStorePopup.IsVisible = false;
+
+                    noticePopup.configure("Once you've completed your pending purchase, return and choose RESTORE PURCHASE to unlock Unlimited.\n\nYou must restore your purchase within 3 days, or it will be cancelled/refunded.", null, null);
+                    noticePopup.show();
+                } else {
+                    appStoreSpinner.IsEnabled = false;
+                    appStorePopup.IsVisible = false;
+                }
+            } else {
+                pendingEnableNotifications = false;
+                pendingEnableSync = false;
+
+                appStoreSpinner.IsEnabled = false;
+                appStorePopup.IsVisible = false;
+
+                noticePopup.configure("Please enable your Internet and try again.", null, null);
+                noticePopup.show();
+            }
+        }
+
         async void OnRestorePurchaseClicked(object sender, EventArgs e)
         {
             purchasePopup.IsVisible = false;

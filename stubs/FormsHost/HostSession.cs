@@ -270,7 +270,7 @@ namespace FormsHost
         // ---- commands -------------------------------------------------------------------------
 
         public const string Help =
-@"commands (TARGET: the [N] shown, #name, or the text shown):
+@"commands (TARGET: the [N] shown, #name, or the text shown; a TARGET of several words in quotes, except after tap):
   tap TARGET            tap a button, toolbar item, tappable label/layout/image, list row
   type TARGET TEXT      type into an entry or editor (replaces its text)
   enter TARGET [TEXT]   the same, then the keyboard's return key (Completed)
@@ -339,8 +339,9 @@ namespace FormsHost
             }
             if (words.Count < 2) return "what? (help lists the commands)";
             PageText.Render(App, items);
-            var target = Find(words[1], cmd == "row" || cmd == "swipe" ? typeof(ListView) : null, cmd != "tap");
-            if (target == null) return "no such element: " + words[1];
+            var targetText = cmd == "tap" ? Rest(1) : words[1];
+            var target = Find(targetText, cmd == "row" || cmd == "swipe" ? typeof(ListView) : null, cmd != "tap");
+            if (target == null) return "no such element: " + targetText;
             switch (cmd)
             {
                 case "tap": return Tap(target.Element, target);
@@ -403,7 +404,7 @@ namespace FormsHost
         ScreenItem Find(string target, Type type, bool hidden)
         {
             var candidates = items.Where(i => type == null ? i.Kind != "list" : type.IsInstanceOfType(i.Element)).ToList();
-            if (int.TryParse(target, out var n))
+            if (int.TryParse(target.Trim('[', ']'), out var n))
                 return type == typeof(ListView) ? candidates.ElementAtOrDefault(n - 1) : items.FirstOrDefault(i => i.Number == n);
             var name = target.TrimStart('#');
             var found = candidates.FirstOrDefault(i => i.Name == name);

@@ -142,8 +142,8 @@ namespace Xamarin.Essentials
 
     public static class DeviceInfo
     {
-        /// <summary>Neither a phone store's platform: the desktop.</summary>
-        public static DevicePlatform Platform => DevicePlatform.Unknown;
+        /// <summary>The desktop stands in for an Android phone, so the app takes its non-iOS (store) branches.</summary>
+        public static DevicePlatform Platform => DevicePlatform.Android;
         public static DeviceIdiom Idiom => DeviceIdiom.Desktop;
     }
 

@@ -284,6 +284,28 @@ namespace Inventory.Tests
             }
         }
 
+        [Fact]
+        public void BuyWithAPurchaseMadeUnlocksRateAppWhichOpensTheStorePage()
+        {
+            using (var app = Skipped())
+            {
+                Plugin.InAppBilling.CrossInAppBilling.TestPurchases.Add(new Plugin.InAppBilling.InAppBillingPurchase
+                    { ProductId = StartPage.UNLIMITED_PRODUCT_ID, State = Plugin.InAppBilling.PurchaseState.Purchased, PurchaseToken = "test" });
+                try
+                {
+                    app.Do("tap Menu");
+                    app.Do("tap Buy unlimited...");
+                    app.Do("tap #buyButton");
+                    app.Do("tap OK");
+                    app.Do("tap Menu");
+                    app.Do("tap Rate app");
+                    Assert.Equal("store page YOUR_ANDROID_PACKAGE_NAME", Plugin.StoreReview.CrossStoreReview.LastRequest);
+                    app.AssertNoErrors();
+                }
+                finally { Plugin.InAppBilling.CrossInAppBilling.TestPurchases.Clear(); }
+            }
+        }
+
         // ---- the import rules (StartPage.loadDataFromString) ------------------------------------
 
         static Tuple<int, string> Load(string text) => StartPage.loadDataFromString(text).Result;

@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.Linq;
 using Amazon.DynamoDBv2.Model;
 using Amazon.SimpleNotificationService;
+using Plugin.InAppBilling;
 using Xamarin.Essentials;
 using Xunit;
 
@@ -49,6 +50,23 @@ namespace Inventory.Tests
                 app.WaitFor("#notificationsButton \"ic_check_box_unchecked.png\"\n  \"OFF\"");
                 Assert.False(TopicExists(topic));
                 Assert.Null(Expirations(topic));
+                app.AssertNoErrors();
+            }
+        }
+
+        [Fact]
+        public void BuyUnlimitedInSettingsRefusesWhileUnpaidAndWithAPurchaseTurnsTheSwitchOn()
+        {
+            using (var app = Open())
+            {
+                app.Do("tap #notificationsButton");
+                Assert.Contains("\"Could not purchase Unlimited at this time. Try again later.\"", app.Do("tap BUY UNLIMITED"));
+                Assert.Contains("#notificationsButton \"ic_check_box_unchecked.png\"\n  \"OFF\"", app.Do("tap OK"));
+                CrossInAppBilling.TestPurchases.Add(new InAppBillingPurchase { ProductId = "iw20200528", State = PurchaseState.Purchased, PurchaseToken = "t" });
+                app.Do("tap #notificationsButton");
+                Assert.Contains("Thanks for purchasing", app.Do("tap BUY UNLIMITED") + app.WaitFor("Thanks for purchasing"));
+                app.Do("tap OK");
+                Assert.Contains("#notificationsButton \"ic_check_box_checked.png\"\n  \"ON\"", app.WaitFor("#notificationsButton \"ic_check_box_checked.png\"\n  \"ON\""));
                 app.AssertNoErrors();
             }
         }
