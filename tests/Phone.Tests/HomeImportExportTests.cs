@@ -295,8 +295,9 @@ namespace Inventory.Tests
                 {
                     app.Do("tap Menu");
                     app.Do("tap Buy unlimited...");
-                    app.Do("tap #buyButton");
-                    app.Do("tap OK");
+                    // The thanks notice's OK, not the OK of the notifications offer now shown behind it.
+                    var ok = app.Do("tap #buyButton").Split('\n').Last(l => l.EndsWith("\"OK\""));
+                    app.Do("tap " + ok.Trim().Split(' ')[1]);
                     app.Do("tap Menu");
                     app.Do("tap Rate app");
                     Assert.Equal("store page YOUR_ANDROID_PACKAGE_NAME", Plugin.StoreReview.CrossStoreReview.LastRequest);

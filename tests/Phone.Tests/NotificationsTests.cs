@@ -67,6 +67,9 @@ namespace Inventory.Tests
                 Assert.Contains("Thanks for purchasing", app.Do("tap BUY UNLIMITED") + app.WaitFor("Thanks for purchasing"));
                 app.Do("tap OK");
                 Assert.Contains("#notificationsButton \"ic_check_box_checked.png\"\n  \"ON\"", app.WaitFor("#notificationsButton \"ic_check_box_checked.png\"\n  \"ON\""));
+                // Off again: the setting lives on in the process, where the next test's app starts.
+                app.Do("tap #notificationsButton");
+                app.WaitFor("#notificationsButton \"ic_check_box_unchecked.png\"\n  \"OFF\"");
                 app.AssertNoErrors();
             }
         }
