@@ -150,24 +150,28 @@ namespace Inventory
 
 			try
 			{
-				// Only topics in the in-memory map are handled, so after a restart, before any
-				// subscribe in this process, nothing is unsubscribed. The map entry and stored ARN
+				// The in-memory map is checked first; otherwise the subscription ARN stored in
+				// preferences is used. The map entry and stored ARN
 				// are removed only after SNS accepts the call.
-				if (topicToSubArnMap != null && topicToSubArnMap.ContainsKey(topicName))
+				var inSubMap = topicToSubArnMap != null && topicToSubArnMap.ContainsKey(topicName);
+				var subPrefsKey = $"sns-subscription-arn_{topicName}";
+				if (inSubMap || Preferences.ContainsKey(subPrefsKey))
 				{
-					var subscriptionArn = topicToSubArnMap[topicName];
+					var subscriptionArn = inSubMap ? topicToSubArnMap[topicName] : Preferences.Get(subPrefsKey, "");
 					await SnsClient.UnsubscribeAsync(subscriptionArn);
-					topicToSubArnMap.Remove(topicName);
+					topicToSubArnMap?.Remove(topicName);
 					// Clear the stored subscription ARN
 					var prefsKey = $"sns-subscription-arn_{topicName}";
 					Preferences.Remove(prefsKey);
 				}
 
-				if (deleteTopic && topicToArnMap != null && topicToArnMap.ContainsKey(topicName))
+				var inTopicMap = topicToArnMap != null && topicToArnMap.ContainsKey(topicName);
+				var topicPrefsKey = "sns-topic-arn_" + topicName;
+				if (deleteTopic && (inTopicMap || Preferences.ContainsKey(topicPrefsKey)))
 				{
-					var snsTopicArn = topicToArnMap[topicName];
+					var snsTopicArn = inTopicMap ? topicToArnMap[topicName] : Preferences.Get(topicPrefsKey, "");
 					await SnsClient.DeleteTopicAsync(snsTopicArn);
-					topicToArnMap.Remove(topicName);
+					topicToArnMap?.Remove(topicName);
 					// Clear the stored SNS topic ARN
 					var prefsKey = "sns-topic-arn_" + topicName;
 					Preferences.Remove(prefsKey);
@@ -580,9 +584,22 @@ namespace Inventory
 			d[ColumnNames.HolderId] = token.HolderId;
 			d[ColumnNames.ResourceId] = token.ResourceId;
 			d[ColumnNames.LeaseExpiry] = token.LeaseExpiry.ToString("O");
-			// The delete has no condition, so it removes the record whatever holder or expiry it
-			// carries by then.
-			await hashDataTable.DeleteItemAsync(d);
+			// The delete removes the record only while it still carries this token's holder and
+			// expiry; a record taken over by another holder is left alone.
+			var condition = new Amazon.DynamoDBv2.DocumentModel.Expression();
+			condition.ExpressionStatement = $"{ColumnNames.HolderId} = :HOLDER AND {ColumnNames.LeaseExpiry} = :EXPIRY";
+			condition.ExpressionAttributeValues[":HOLDER"] = token.HolderId;
+			condition.ExpressionAttributeValues[":EXPIRY"] = token.LeaseExpiry.ToString("O");
+			var conditionalOperation = new Amazon.DynamoDBv2.DocumentModel.DeleteItemOperationConfig();
+			conditionalOperation.ConditionalExpression = condition;
+			try
+			{
+				await hashDataTable.DeleteItemAsync(d, conditionalOperation);
+			}
+			catch (Amazon.DynamoDBv2.Model.ConditionalCheckFailedException)
+			{
+				// The lock is no longer held under this token.
+			}
 		}
 
 		static string holderId = null;

@@ -303,8 +303,12 @@ namespace Inventory.Tests
                 string account = app.OnUi(() => AWSUtils.SyncAccountId);
                 app.Do("back");
                 var client = Dynamo();
+                // A lease that ran out is taken over; releasing it afterwards leaves the new holder's lock.
+                var expired = AWSUtils.AcquireLockAsync(client, account, TimeSpan.FromMilliseconds(1)).Result;
+                System.Threading.Thread.Sleep(50);
                 var held = AWSUtils.AcquireLockAsync(client, account, TimeSpan.FromMinutes(1)).Result;
                 Assert.NotNull(held);
+                AWSUtils.ReleaseLockAsync(client, expired).Wait();
                 Assert.Null(AWSUtils.AcquireLockAsync(client, account, TimeSpan.FromMinutes(1)).Result);
                 app.OnUi(() => App.itemDAO.Create("Rice", 1));
                 app.Do("tap SYNC NOW");
