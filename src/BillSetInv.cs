@@ -216,6 +216,8 @@ namespace Inventory
                 bool isExists = true;
                 foreach (DataRow row in (billSetInvDS.Tables["BillMeta"].Rows))
                 {
+                    if (row.RowState == DataRowState.Deleted)
+                        continue;
                     if (row["MetaColId"].ToString() == "#13")
                     {
                         isExists = false;
