@@ -270,6 +270,7 @@ namespace Inventory
             foreach (ItemModel itemModel in itemModels)
             {
                 itemModel.IsCheckable = false;
+                itemModel.IsChecked = false;
             }
 
             deleteMode = false;

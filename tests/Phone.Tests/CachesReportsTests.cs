@@ -80,11 +80,16 @@ namespace Inventory.Tests
                 NewItem(app, "Jug", "Storage", cacheId: 2);
                 NewItem(app, "Barrel", "Storage", cacheId: 2);
                 NewItem(app, "Bottle", "Storage", cacheId: 1);
+                NewItem(app, "Lamp", "Illumination", cacheId: 2);
                 app.Do("tab Caches");
                 app.Do("row listView Bug-out bag");
+                // A row checked in a delete mode that was cancelled is not deleted with the swiped one.
+                app.Do("tap Delete");
+                app.Do("row listView Gear");
+                Press(app, "button", "CANCEL");
                 app.Do("swipe listView Water Delete");
-                Assert.Contains("list #listView (0 rows)", app.Screen);
-                Assert.Equal(new[] { "Bottle" }, app.OnUi(() => App.itemDAO.Get().Select(i => i.Name).ToArray()));
+                Assert.Contains("list #listView (2 rows)", app.Screen);
+                Assert.Equal(new[] { "Bottle", "Lamp" }, app.OnUi(() => App.itemDAO.Get().Select(i => i.Name).ToArray()));
                 Assert.True(app.OnUi(() => App.itemGroupDAO.Get().Any(g => g.Name == "Storage")));
                 app.AssertNoErrors();
             }
