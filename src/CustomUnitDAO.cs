@@ -24,7 +24,7 @@ namespace Inventory
         public CustomUnitDAO(bool testing = false)
         {
             // get the path to the database file
-            var dbPath = "Data Source=:memory:";
+            var dbPath = ":memory:";
             if (!testing)
             {
                 dbPath = DependencyService.Get<IFileHelper>()
