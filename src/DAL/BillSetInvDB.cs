@@ -51,6 +51,7 @@ namespace Inventory.DAL
                     }
 
                     dataBase.UpdateDataset(billSetInvDS, entry, tran, "AllMast", "AllMastId");
+                    dataBase.UpdateDataset(allListDS, entry, tran, "AllList", "AllMastId");
                     dataBase.UpdateDataForHO(billSetInvDS, entry, tran, "AllMast", "AllMastId");
                     tran.Commit();
                     return true;
