@@ -20,8 +20,8 @@ namespace Inventory.DAL
         {
             string strSql=" SELECT     (SUM(SalesQty) - SUM(PurchQty))* "+ sp +" AS SalesQty, (SUM(MSalesQty) - SUM(MPurchQty))* "+ sp +" AS MSalesQty,  (SUM(TSalesQty) - SUM(TPurchQty)) * "+ sp +" AS TSalesQty, ( SUM(cr) - SUM(dr))*"+ sp +" AS Amount,sum(TAx) as TaxAmt , ItAll.itName, ItAll.CitCode ,ItAll.itnamek FROM    ItRefDet " +
 				" left join ItAll on itrefdet.Itmastid = ItAll.itmastid " +
-						" and itrefdet.r = 0 and itrefdet.t = 0 "+
-					" where  " + strCondistrig + " group by ItAll.itname, ItAll.citcode,ItAll.itnamek ";
+					" where  " + strCondistrig + " and itrefdet.r = 0 and itrefdet.t = 0 "+
+					" group by ItAll.itname, ItAll.citcode,ItAll.itnamek ";
 			DataAccess.DataBase db=new DataAccess.DataBase();
 			IDbConnection dbConn =db.GetConnection();
 			DataSet ds;
@@ -59,7 +59,7 @@ namespace Inventory.DAL
 			string strSql=" SELECT (SUM(SalesQty) - SUM(PurchQty))*"+ sp +" AS SalesQty,(SUM(MSalesQty) - SUM(MPurchQty))*"+ sp +" AS MSalesQty,  (SUM(TSalesQty) - SUM(TPurchQty) )*"+ sp +" AS TSalesQty, (SUM(cr) - SUM(dr))*"+ sp  +" AS Amount, ItAll.itName, ItAll.CitCode, ItAll.ItGrpName, ItAll.itnamek,isnull(account.account,'') as AcHead,isnull(acsub.account,'') as acno,isnull(acsub.ECCNo,'') as ECCNo, isnull(acsub.name,'') as PartyName,0 as TotDr, 0 as TotCr,billmast.BillNo, Billmast.Dt,BillMast.VCNO,billmast.Pfix,Billmast.Sfix, "+
 				"  CASE WHEN Pipeproduct.QtyColumn=0 THEN 0 ELSE (SUM(SalesQty) - SUM(PurchQty))*"+ sp + " END as SevaQty,Narration.Narration,Narration.NarrationK " +
 				"  ,Acsub.TaxNo "+
-				"  FROM ItRefDet  left join ItAll on itrefdet.Itmastid = ItAll.itmastid  left join account on itrefdet.acmastid = account.acmastid  left join acsub on itrefdet.acsubid = acsub. acmastid  left join billmast on itrefdet.billmastid = billmast.billmastid  left join AcMast on itrefdet.AcMastid = AcMast.AcMastid  left join ItRefMast on itrefdet.ItRefMastid = ItRefMast.ItRefMastid  left join Pipeproduct on ItAll.pipeProductid = Pipeproduct.pipeProductid   Left join narration on billmast.billmastid = narration.Billmastid  and narration.R = 0 and narration.T = 0  where  " + strCondistrig + " and itrefdet.r = 0 and itrefdet.t = 0 and narration.R = 0 and narration.T = 0  group by ItAll.itname, ItAll.citcode,ItAll.ItGrpName,ItAll.itnamek, account.account, acsub.account,acsub.eccno , acsub.name, billmast.BillNo,BillMast.VCNO,billmast.Pfix,Billmast.Sfix,Billmast.Dt,Pipeproduct.QtyColumn,Narration.Narration,Narration.NarrationK ,AcSub.TaxNo "+
+				"  FROM ItRefDet  left join ItAll on itrefdet.Itmastid = ItAll.itmastid  left join account on itrefdet.acmastid = account.acmastid  left join acsub on itrefdet.acsubid = acsub. acmastid  left join billmast on itrefdet.billmastid = billmast.billmastid  left join AcMast on itrefdet.AcMastid = AcMast.AcMastid  left join ItRefMast on itrefdet.ItRefMastid = ItRefMast.ItRefMastid  left join Pipeproduct on ItAll.pipeProductid = Pipeproduct.pipeProductid   Left join narration on billmast.billmastid = narration.Billmastid  and narration.R = 0 and narration.T = 0  where  " + strCondistrig + " and itrefdet.r = 0 and itrefdet.t = 0  group by ItAll.itname, ItAll.citcode,ItAll.ItGrpName,ItAll.itnamek, account.account, acsub.account,acsub.eccno , acsub.name, billmast.BillNo,BillMast.VCNO,billmast.Pfix,Billmast.Sfix,Billmast.Dt,Pipeproduct.QtyColumn,Narration.Narration,Narration.NarrationK ,AcSub.TaxNo "+
 				" Order by ItAll.ItGrpName,ItAll.citcode, Billmast.Dt, Billmast.BillNo ";
 			DataAccess.DataBase db=new DataAccess.DataBase();
 			IDbConnection dbConn =db.GetConnection();
