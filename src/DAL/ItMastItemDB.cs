@@ -136,7 +136,10 @@ namespace Inventory.DAL
              }
              finally
              {
-                 tran.Dispose();
+                 if (tran != null)
+                 {
+                     tran.Dispose();
+                 }
              }
          }
 
@@ -625,7 +628,7 @@ namespace Inventory.DAL
             DataBase dataBase = new DataBase();
             using (IDbConnection conn = dataBase.GetConnection())
             {
-                strItparentId = (string)dataBase.ExecuteScalar(conn, CommandType.Text, strSql);
+                strItparentId = dataBase.ExecuteScalar(conn, CommandType.Text, strSql) as string;
             }
 
             return strItparentId;
