@@ -51,6 +51,7 @@ namespace Inventory.DAL
             }
             catch
             {
+                throw;
             }
             return itrefMastID;
 
