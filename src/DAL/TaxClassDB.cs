@@ -1,4 +1,5 @@
 using System;
+using System.Globalization;
 using System.Linq;
 using System.Data;
 using Inventory.DS;
@@ -247,7 +248,7 @@ namespace Inventory.DAL
         public string getTaxClassID(string vatParentID, decimal taxRate)
         {
             string strSql = "SELECT VatClassId FROM VatClass " + Settings.dbNoLockString + " WHERE R = 0 AND T = 0 AND VatParentID ='" + escapeSql(vatParentID)
-                            + "' AND TaxRate = " + taxRate;
+                            + "' AND TaxRate = " + taxRate.ToString(CultureInfo.InvariantCulture);
             object result;
             DataBase dataBase = new DataBase();
             using (IDbConnection conn = dataBase.GetConnection())
@@ -294,7 +295,7 @@ namespace Inventory.DAL
         public string getVatItClassId(double taxRate, string vcType)
         {
 
-            string strSql = "SELECT VatITclass.* FROM VatITclass " + Settings.dbNoLockString + " WHERE VatITclass.R = 0 AND VatITclass.T = 0 AND VatITclass.TaxRate = " + taxRate + "";
+            string strSql = "SELECT VatITclass.* FROM VatITclass " + Settings.dbNoLockString + " WHERE VatITclass.R = 0 AND VatITclass.T = 0 AND VatITclass.TaxRate = " + taxRate.ToString(CultureInfo.InvariantCulture) + "";
             string vatItClassId = string.Empty;
             DataSet dsetTemp;
             DataBase dataBase = new DataBase();
