@@ -83,6 +83,9 @@ namespace Inventory.DAL
                         throw new Exception("Duplicate Number");
                     }
 
+                    //To update Track no field in ItRef & ItRefMast
+                    updateTrackNo(tradeINTSTOCKTRDS, tran, dataBase);
+
                     dataBase.UpdateDataset(tradeINTSTOCKTRDS, entry, tran);
                      dataBase.UpdateDataForHO(tradeINTSTOCKTRDS, entry, tran, "BillMast", "BillMastId");
                     tran.Commit();
