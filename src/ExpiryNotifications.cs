@@ -153,6 +153,8 @@ namespace Inventory
                     bool busy = await UpdateSemaphore.WaitAsync(0);
                     if (busy)
                     {
+                        try
+                        {
                         string[] dateTags = await DateTags().ConfigureAwait(false);
                         string newDateTags = string.Join(",", dateTags);
                         // "unset" never equals a joined tag list. Even zero tags, which join to an
@@ -215,7 +217,11 @@ namespace Inventory
                             // Send the last message in case a VM just opened
                             MessagingCenter.Send(lastMessage, "ExpiryNotificationsStatusMessage");
                         }
-                        UpdateSemaphore.Release();
+                        }
+                        finally
+                        {
+                            UpdateSemaphore.Release();
+                        }
                     }
                 }
                 else // Internet is off
