@@ -25,10 +25,10 @@ namespace Inventory
         {
             DataRow myGoodsMastRow = grnDcDS.Tables["Goodsmast"].Rows[0];
             setdatatoGoodsMast(myGoodsMastRow, entry);
-            setdatatoGoodsAdd(grnDcDS.Tables["GoodsAdd"], myGoodsMastRow, grnDcDS.Tables["ItRefDet"]);
-            // The ItRefDet table is rebuilt here from ItRef_F. So TotItem, set in the call above,
-            // counts the ItRefDet rows that existed before the rebuild.
+            // The ItRefDet table is rebuilt here from ItRef_F. So TotItem, set in the call below,
+            // counts the rebuilt ItRefDet rows.
             setdatatoItRefDet(grnDcDS, myGoodsMastRow, entry, strLocId, strPhid);
+            setdatatoGoodsAdd(grnDcDS.Tables["GoodsAdd"], myGoodsMastRow, grnDcDS.Tables["ItRefDet"]);
         }
         private void setdatatoGoodsMast(DataRow myGoodsMastRow, EntryEnum entry)
         {
@@ -460,7 +460,7 @@ namespace Inventory
             {
                 // A non-zero item tax rate must match the percentage of some item VAT term on the
                 // bill. A rate of 0 is never checked.
-                string strCondition = "TermTypeId='#ALLMAONITEMVATRATE' AND Percentage = " + taxRate;
+                string strCondition = "TermTypeId='#ALLMAONITEMVATRATE' AND Percentage = " + taxRate.ToString(System.Globalization.CultureInfo.InvariantCulture);
                 DataRow[] dtrGoodsTerm = dtbGoodsTerm.Select(strCondition);
                 if (dtrGoodsTerm.Length <= 0)  //expresn Not found
                 {
