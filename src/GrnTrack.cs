@@ -158,7 +158,7 @@ namespace Inventory
                 {
                     if (oldGrnTrackDetTable.Rows.Count != 0)
                     {
-                        strFilterCodition = "ItMastId = '" + newGrnTrackRow["ItMastId"] + "' AND GrnTrackMastId ='" + newGrnTrackRow["GrnTrackMastId"] + "'";
+                        strFilterCodition = "ItMastId = '" + newGrnTrackRow["ItMastId"] + "' AND GrnTrackMastId ='" + newGrnTrackRow["GrnTrackMastId"] + "' AND (R IS NULL OR R = 0)";
                         DataRow[] oldGrnTrackSummary = oldGrnTrackDetTable.Select(strFilterCodition);
                         if (oldGrnTrackSummary.Length > 0)
                         {
