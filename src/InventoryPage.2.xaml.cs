@@ -42,6 +42,7 @@ namespace Inventory
             foreach (ItemModel model in itemModels)
             {
                 model.IsCheckable = false;
+                model.IsChecked = false;
             }
             deleteMode = false;
         }

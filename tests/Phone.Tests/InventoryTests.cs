@@ -123,6 +123,11 @@ namespace Inventory.Tests
                 NewItem(app, "Zucchini", "Food");
                 NewItem(app, "Yams", "Food");
                 app.Do("tab Inventory");
+                // A row checked in a delete mode that was cancelled is not deleted with the swiped one.
+                app.Do("tap Menu");
+                app.Do("tap \"Delete items...\"");
+                app.Do("row listView Yams");
+                Press(app, "button", "CANCEL");
                 var list = app.Do("swipe listView Zucchini Delete");
                 Assert.DoesNotContain("Zucchini", list);
                 Assert.Contains("Yams", list);
