@@ -4,6 +4,7 @@ using System.Collections.ObjectModel;
 using System.Diagnostics;
 using System.IO;
 using System.Linq;
+using System.Threading;
 using System.Threading.Tasks;
 using Newtonsoft.Json;
 using Xamarin.Essentials;
@@ -32,6 +33,7 @@ namespace Inventory
         /// </summary>
         private bool[] quickLabelSelected;
         private ItemGroup defaultItemAddGroup = null;
+        private readonly SemaphoreSlim setupUiLock = new SemaphoreSlim(1, 1);
 
         // for exporting inventory
         private const int CSV_EXPORT = 0;
@@ -156,6 +158,7 @@ namespace Inventory
 
         async private void setupUi()
         {
+            await setupUiLock.WaitAsync();
             // Data loading runs on the thread pool. Label and box updates are sent back to the
             // main thread below.
             await Task.Run(async () =>
@@ -249,6 +252,7 @@ namespace Inventory
             // with a new collection rather than refilled, the list must be given the new instance
             // here.
             listView.ItemsSource = itemModels;
+            setupUiLock.Release();
         }
 
         private void buildQuickList(ItemGroup itemGroup)
@@ -311,7 +315,7 @@ namespace Inventory
                 // The default group may have been deleted on another page since the last refresh.
                 // Rebuilding picks a group that exists instead of creating an item in a missing
                 // one.
-                if (!App.itemGroupDAO.Exists(defaultItemAddGroup.Id))
+                if (defaultItemAddGroup == null || !App.itemGroupDAO.Exists(defaultItemAddGroup.Id))
                 {
                     setupUi();
                 }
@@ -337,7 +341,7 @@ namespace Inventory
                 // visible.
                 Device.BeginInvokeOnMainThread(() => {searchEntry.Focus();});
             }
-            else if (toolbarItem.Text.Equals("Jump to Category"))
+            else if (toolbarItem.Text.Equals("Jump to Category") && defaultItemAddGroup != null)
             {
                 List<string> categoryTree = await CategoryTreeList();
                 customPicker.configure(
