@@ -33,7 +33,7 @@ namespace Inventory
         public ItemDAO(bool testing = false)
         {
             // get the path to the database file
-            var dbPath = "Data Source=:memory:";
+            var dbPath = ":memory:";
             if (!testing)
             {
                 dbPath = DependencyService.Get<IFileHelper>()
@@ -127,8 +127,8 @@ namespace Inventory
                 Item origItem = Get(item.Id);
                 // The expiry listeners are told when either the date or the batches change.
                 saveExpiry = origItem.ExpiredDate != item.ExpiredDate || origItem.Batches != item.Batches;
-                // A name change re-links the barcode to the new name.
-                saveBarcode = origItem.Name != item.Name;
+                // A name or barcode change re-links the barcode to the item's name.
+                saveBarcode = origItem.Name != item.Name || origItem.Barcode != item.Barcode;
 
                 // The update and its change message happen only on a real value change. The expiry
                 // and barcode steps below still run either way.
