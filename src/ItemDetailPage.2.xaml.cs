@@ -585,7 +585,9 @@ namespace Inventory
         {
             // The label holds the working quantity. The entry text is copied back only here when
             // focus leaves.
-            batchQuantityLabel.Text = batchOnHandEntry.Text;
+            if (!string.IsNullOrWhiteSpace(batchOnHandEntry.Text)) {
+                batchQuantityLabel.Text = batchOnHandEntry.Text;
+            }
             batchOnHandLayout.IsVisible = true;
             batchOnHandEditLayout.IsVisible = false;
             batchOnHandLayout.ForceLayout();

@@ -313,6 +313,10 @@ namespace Inventory.Tests
                 Assert.Equal(7, ItemNamed(app, "Soup").Quantity);
                 app.Do("tap " + BatchRows(app)[0]);          // the first batch: 4, 2027-05-01
                 app.Do("tap batchOnHandLayout");
+                var popup = app.Do("type batchOnHandEntry ");        // cleared: the count stays 4, and the popup's + counts on from it
+                var plus = Regex.Matches(popup, @"button \[(\d+)\] ""\+""").Last().Groups[1].Value;
+                Assert.Contains("#batchOnHandLayout \"5 | units\"", app.Do("tap " + plus));
+                app.Do("tap batchOnHandLayout");
                 app.Do("type batchOnHandEntry 3");
                 app.Do("tap okEditBatchButton");
                 Assert.Equal(6, ItemNamed(app, "Soup").Quantity);
