@@ -72,13 +72,15 @@ namespace Inventory
         void OnOkNoticeClicked(object sender, System.EventArgs e)
         {
             IsVisible = false;
-            if (okNoticeCallback != null)
+            OkNoticeCallback callback = okNoticeCallback;
+            TaskCompletionSource<bool> completion = taskCompletionSource;
+            okNoticeCallback = null;
+            if (callback != null)
             {
-                okNoticeCallback();
-                okNoticeCallback = null;
+                callback();
             }
-            if (taskCompletionSource != null) {
-                taskCompletionSource.SetResult(true);
+            if (completion != null) {
+                completion.SetResult(true);
             }
         }
 
