@@ -54,6 +54,7 @@ namespace Inventory
             {
                 choices["bugout-bag"] = true;
                 choices["minimum"] = false;
+                choices["comfort"] = false;
                 choices["deluxe"] = true;
             }
             bugoutBagButton.Source = checkboxSourceForChoice("bugout-bag");

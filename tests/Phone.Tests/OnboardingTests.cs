@@ -72,6 +72,11 @@ namespace Inventory.Tests
                 Assert.IsType<OnboardDisastersPage>(app.Page);
                 Assert.Contains("\"Portable kits  \"", screen);
                 Assert.Contains("Our recommendation extends the Shelter-in-place pack", app.Do("tap 4"));
+                // Tornadoes pick the Deluxe bag; a size chosen instead stays the only one on the way back.
+                Run(app, "tap OK", "tap #shelterInPlaceButton", "tap #tornadoButton", "tap NEXT", "tap NEXT", "tap #comfortButton", "tap BACK");
+                screen = app.Do("tap NEXT");
+                Assert.Contains("#comfortButton \"ic_radio_button_unchecked.png\"", screen);
+                Assert.Contains("#deluxeButton \"ic_radio_button_checked.png\"", screen);
                 app.AssertNoErrors();
             }
         }
