@@ -383,7 +383,7 @@ namespace Inventory
             }
             catch (CodeMismatchException)
             {
-                toggleAccountCodeLayout(true, true, false);
+                toggleNewPasswordLayout(true, true, false);
 
                 noticePopup.configure("Invalid verification code, please try again.");
                 noticePopup.show();

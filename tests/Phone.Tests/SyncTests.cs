@@ -211,6 +211,11 @@ namespace Inventory.Tests
                 app.WaitFor("Setting new password");
                 app.Do("tap OK");
                 app.Do("type #newPasswordEntry N3wPassw0rd!");
+                // A wrong code leaves the new-password fields ready for another try.
+                app.Do("type #verificationCodeEntry x");
+                app.Do("tap SET PASSWORD");
+                app.WaitFor("Invalid verification code");
+                app.Do("tap OK");
                 app.Do("type #verificationCodeEntry " + LocalUserPool.CodeFor(email));
                 app.Do("tap SET PASSWORD");
                 app.WaitFor("already holds");
