@@ -106,7 +106,7 @@ namespace Inventory
             string filterExpre = "AcmastId <>'" + myBillMastRow["AcmastId"] + "'";
             if (!myBillMastRow.IsNull("AcSubId"))
             {
-                filterExpre = filterExpre + " AND AcSubId <>'" + myBillMastRow["AcSubId"] + "'";
+                filterExpre = filterExpre + " OR AcSubId <>'" + myBillMastRow["AcSubId"] + "'";
             }
             DataRow[] drRows = dtbBillGoods.Select(filterExpre);
             if (drRows.Length > 0)
@@ -538,7 +538,7 @@ namespace Inventory
             
             if (boolval)
             {
-                string vcTypeId = tradeINOUTDS.Tables["Billmast"].Rows[0]["VcTypeSubId"].ToString();
+                string vcTypeId = tradeINOUTDS.Tables["Billmast"].Rows[0]["VcTypeID"].ToString();
 
                 BillSetInv billSetInv = new BillSetInv();
                 Inventory.Model.BillTypeAct billTypeAct = billSetInv.getBillTypeProperties(tradeINOUTDS.Tables["Billmast"].Rows[0]["VcTypeSubId"].ToString());
