@@ -250,6 +250,7 @@ namespace Inventory
             foreach (ItemModel im in itemModels)
             {
                 im.IsCheckable = false;
+                im.IsChecked = false;
             }
 
             deleteMode = false;

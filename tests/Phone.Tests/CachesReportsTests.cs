@@ -108,6 +108,10 @@ namespace Inventory.Tests
                 Press(app, "button", "DELETE");
                 var list = app.Do("tap YES");
                 Assert.DoesNotContain("Vehicle", list);
+                // A cache checked in a delete mode that was cancelled is not deleted with the swiped one.
+                app.Do("tap Delete");
+                app.Do("row listView Shelter-in-place");
+                Press(app, "button", "CANCEL");
                 list = app.Do("swipe listView Bug-out Delete");
                 Assert.DoesNotContain("Bug-out bag", list);
                 Assert.Contains("Shelter-in-place", list);
