@@ -16,7 +16,7 @@ namespace Inventory
         /// </summary>
         public BarcodeDAO(Boolean testing = false)
         {
-            String databasePath = "Data Source=:memory:";
+            String databasePath = ":memory:";
             if (!testing)
             {
                 databasePath = DependencyService.Get<IFileHelper>().GetLocalDBFilePath("BarcodeSQLite.db3");

@@ -12,7 +12,7 @@ namespace Inventory
 
         public CacheDAO(Boolean testing = false)
         {
-            String databasePath = "Data Source=:memory:";
+            String databasePath = ":memory:";
             if (!testing)
             {
                 databasePath = DependencyService.Get<IFileHelper>().GetLocalDBFilePath("CacheSQLite.db3");

@@ -25,7 +25,7 @@ namespace Inventory
             connectionCount++;
             Debug.WriteLine("ItemGroupDAO+ connectionCount=" + connectionCount);
             // get the path to the database file
-            var dbPath = "Data Source=:memory:";
+            var dbPath = ":memory:";
             if (!testing)
             {
                 dbPath = DependencyService.Get<IFileHelper>()

@@ -190,7 +190,7 @@ namespace Inventory
         {
             // SQL database connection open
             // If the database doesn't exist, it is created
-            string path = "Data Source=:memory:";
+            string path = ":memory:";
             if (!testing)
             {
                 path = DependencyService.Get<IFileHelper>().GetLocalDBFilePath("ItemsReference.db3");
