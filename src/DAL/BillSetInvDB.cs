@@ -63,7 +63,10 @@ namespace Inventory.DAL
             }
             finally
             {
-                tran.Dispose();
+                if (tran != null)
+                {
+                    tran.Dispose();
+                }
             }
         }
 
