@@ -5,7 +5,7 @@ using static Inventory.Tests.InventoryTests;
 
 namespace Inventory.Tests
 {
-    /// <summary>Issue 9: the Caches tab, the cache and unit editors and the Reports tab.</summary>
+    /// <summary>The Caches tab, the cache and unit editors and the Reports tab.</summary>
     public class CachesReportsTests
     {
         static int CacheId(PhoneApp app, string name) => app.OnUi(() => App.cacheDAO.GetForName(name).Id);

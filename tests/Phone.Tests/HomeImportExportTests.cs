@@ -11,7 +11,7 @@ using Xunit;
 
 namespace Inventory.Tests
 {
-    /// <summary>Issue 11: Home, the news, the purchase popup, export and import.</summary>
+    /// <summary>Home, the news, the purchase popup, export and import.</summary>
     public class HomeImportExportTests
     {
         const string Header = "Cache,Category,SubCategory,Item,OnHand,Desired,Units,Expires,Batches,Notes\n";

@@ -5,7 +5,7 @@ using Xunit;
 
 namespace Inventory.Tests
 {
-    /// <summary>Issue 8: the Inventory tab, a category, an item's details and the category editor.</summary>
+    /// <summary>The Inventory tab, a category, an item's details and the category editor.</summary>
     public class InventoryTests
     {
         internal static PhoneApp Skipped()

@@ -9,7 +9,7 @@ using Xunit;
 
 namespace Inventory.Tests
 {
-    /// <summary>Issue 14: expiry notifications and the rest of Settings.</summary>
+    /// <summary>Expiry notifications and the rest of Settings.</summary>
     public class NotificationsTests : SettingsFixture
     {
         static string Topic(PhoneApp app) => app.OnUi(() => "iw-notify-device_" + AWSUtils.DeviceId);

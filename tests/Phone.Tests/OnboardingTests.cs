@@ -3,7 +3,7 @@ using Xunit;
 
 namespace Inventory.Tests
 {
-    /// <summary>Issue 10: the onboarding questionnaire and the inventory it builds.</summary>
+    /// <summary>The onboarding questionnaire and the inventory it builds.</summary>
     public class OnboardingTests
     {
         static string Run(PhoneApp app, params string[] commands)

@@ -11,7 +11,7 @@ using Xunit;
 namespace Inventory.Tests
 {
     /// <summary>
-    /// Issue 12: "scan barcode" on an item, and the lookup order behind it: the local BarcodeDAO,
+    /// "Scan barcode" on an item, and the lookup order behind it: the local BarcodeDAO,
     /// the shared iw-barcodes table, the UPC database, the food API (the local servers of
     /// stubs/start-services.sh).
     /// </summary>

@@ -3,7 +3,7 @@ using Xunit;
 
 namespace Inventory.Tests
 {
-    /// <summary>Issue 7: the first start, skipping onboarding, a second start and the main tabs.</summary>
+    /// <summary>The first start, skipping onboarding, a second start and the main tabs.</summary>
     public class StartTests
     {
         static void Skip(PhoneApp app)

@@ -107,7 +107,7 @@ namespace Inventory.Tests
         }
     }
 
-    /// <summary>Issue 13: the sync account and the cloud sync.</summary>
+    /// <summary>The sync account and the cloud sync.</summary>
     public class SyncTests : SettingsFixture
     {
         [Fact]

@@ -1,7 +1,7 @@
 Imports Inventory
 Imports CrystalDecisions.Windows.Forms
 
-''' <summary>The report windows' jobs (J26-J38), each opened through frmmain's reports menu.</summary>
+''' <summary>The report windows' jobs, each opened through frmmain's reports menu.</summary>
 <Collection("program")>
 Public Class ReportTests
 
@@ -38,7 +38,7 @@ Public Class ReportTests
     End Function
 
     <Fact>
-    Public Sub J26_IncomingReportShowsTheLinesWithTheirPriceAndFiltersBySupplier()
+    Public Sub IncomingReportShowsTheLinesWithTheirPriceAndFiltersBySupplier()
         Run(Sub()
                 Prepare()
                 Dim f = Main.frminrepo
@@ -52,7 +52,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub J27_OutgoingReportFiltersByReceiverAndPrintsOneVoucher()
+    Public Sub OutgoingReportFiltersByReceiverAndPrintsOneVoucher()
         Run(Sub()
                 Prepare()
                 Dim f = Main.frmoutrepo
@@ -72,7 +72,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub J28_ItemsReportListsEveryItemWithItsIncomingAndFiltersByWarehouse()
+    Public Sub ItemsReportListsEveryItemWithItsIncomingAndFiltersByWarehouse()
         Run(Sub()
                 Prepare()
                 Dim f = Main.frmgoodrepo
@@ -87,7 +87,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub J29_DamagedReportFiltersByItemAndPrintsOneVoucher()
+    Public Sub DamagedReportFiltersByItemAndPrintsOneVoucher()
         Run(Sub()
                 Prepare()
                 Dim f = Main.badreport
@@ -106,7 +106,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub J30_ReturnsVoucherReportFiltersByVoucher()
+    Public Sub ReturnsVoucherReportFiltersByVoucher()
         Run(Sub()
                 Prepare()
                 Dim f = Main.rtnreport
@@ -119,7 +119,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub J31_StockReportOpensTheStockViewerForTheChosenWarehouse()
+    Public Sub StockReportOpensTheStockViewerForTheChosenWarehouse()
         Run(Sub()
                 Prepare()
                 Dim f = Main.invreport
@@ -140,7 +140,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub J32_SuppliersReportFiltersByNationality()
+    Public Sub SuppliersReportFiltersByNationality()
         Run(Sub()
                 Prepare()
                 Dim f = Main.suppreport
@@ -153,7 +153,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub J33_ReceiversReportOpensTheViewerForTheChosenReceiver()
+    Public Sub ReceiversReportOpensTheViewerForTheChosenReceiver()
         Run(Sub()
                 Prepare()
                 Dim f = Main.recevreport
@@ -172,7 +172,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub J34_LimitsReportOpensOnTheMinimumAndFiltersByWarehouse()
+    Public Sub LimitsReportOpensOnTheMinimumAndFiltersByWarehouse()
         Run(Sub()
                 Prepare()
                 Dim f = Main.Statistics
@@ -190,7 +190,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub J08_TickerViewReportItemsOpenTheLimitsReportWithItsRows()
+    Public Sub TickerViewReportItemsOpenTheLimitsReportWithItsRows()
         Run(Sub()
                 Prepare()
                 Main.Statistics.Visible = False
@@ -224,7 +224,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub J35_ReturnsReportFiltersBySupplier()
+    Public Sub ReturnsReportFiltersBySupplier()
         Run(Sub()
                 Prepare()
                 Dim f = Main.returnesreport
@@ -237,7 +237,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub J36_ReceiversActivityFiltersByReceiver()
+    Public Sub ReceiversActivityFiltersByReceiver()
         Run(Sub()
                 Prepare()
                 Dim f = Main.reactive
@@ -250,7 +250,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub J37_SuppliersActivityFiltersByWarehouse()
+    Public Sub SuppliersActivityFiltersByWarehouse()
         Run(Sub()
                 Prepare()
                 Dim f = Main.suppactive
