@@ -150,8 +150,8 @@ namespace Inventory
                 {
                     // True when the semaphore was taken. When false, another Update holds it and
                     // this call ends without sending any status.
-                    bool busy = await UpdateSemaphore.WaitAsync(0);
-                    if (busy)
+                    bool acquired = await UpdateSemaphore.WaitAsync(0);
+                    if (acquired)
                     {
                         try
                         {
