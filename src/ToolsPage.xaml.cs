@@ -79,25 +79,25 @@ namespace Inventory
                         // previous notificationsOn but still re-enables the button.
                         switch (message.Status)
                         {
-                            case 0:
-                            case 1:
-                            case 2:
+                            case ExpiryNotifications.STATE_ON:
+                            case ExpiryNotifications.STATE_ON_ERROR:
+                            case ExpiryNotifications.STATE_ON_NEEDS_INTERNET:
                                 notificationsOn = true;
                                 notificationsStatusLabel.Text = "ON";
-                                if (message.Status == 2)
+                                if (message.Status == ExpiryNotifications.STATE_ON_NEEDS_INTERNET)
                                 {
                                    notificationsStatusLabel.Text = "ON (Need Internet)";
                                 }
-                                else if (message.Status == 1)
+                                else if (message.Status == ExpiryNotifications.STATE_ON_ERROR)
                                 {
                                    notificationsStatusLabel.Text = "ON (Error)";
                                 }
                                 break;
-                            case 3:
-                            case 4:
+                            case ExpiryNotifications.STATE_OFF:
+                            case ExpiryNotifications.STATE_OFF_NEEDS_PERMISSIONS:
                                 notificationsOn = false;
                                 notificationsStatusLabel.Text = "OFF";
-                                if (message.Status == 4)
+                                if (message.Status == ExpiryNotifications.STATE_OFF_NEEDS_PERMISSIONS)
                                 {
                                     notificationsStatusLabel.Text = "OFF (Permissions)";
                                 }
