@@ -279,22 +279,22 @@ namespace Inventory.Tests
             using (var app = Open())
             {
                 int After(int syncEvent) { SyncUtils.RunFSM(syncEvent).Wait(); return SyncUtils.DetermineCurrentState(); }
-                Assert.Equal(4, SyncUtils.DetermineCurrentState());
-                Assert.Equal(7, After(0));
-                Assert.Equal(5, After(2));
-                Assert.Equal(7, After(3));
-                Assert.Equal(6, After(4));
-                Assert.Equal(4, After(1));
-                Assert.Equal(7, After(0));
-                Assert.Equal(8, After(7));
+                Assert.Equal(SyncUtils.STATUS_OFF, SyncUtils.DetermineCurrentState());
+                Assert.Equal(SyncUtils.STATUS_SIGN_IN, After(0));
+                Assert.Equal(SyncUtils.STATUS_VERIFY_EMAIL, After(2));
+                Assert.Equal(SyncUtils.STATUS_SIGN_IN, After(3));
+                Assert.Equal(SyncUtils.STATUS_VERIFY_PASSWORD, After(4));
+                Assert.Equal(SyncUtils.STATUS_OFF, After(1));
+                Assert.Equal(SyncUtils.STATUS_SIGN_IN, After(0));
+                Assert.Equal(SyncUtils.STATUS_SIGN_IN_FAILED, After(7));
                 Assert.Contains("\"Data sync:\"\n  \"SIGN-IN FAILED\"", app.Do("back"));
                 SyncUtils.CurrentState.Token = "not-a-token";
-                Assert.Equal(1, After(5));
+                Assert.Equal(SyncUtils.STATUS_ON_ERROR, After(5));
                 Assert.Contains("\"ON (Needs retry)\"", app.Do("show"));
                 app.Do("network off");
-                Assert.Equal(2, SyncUtils.DetermineCurrentState());
+                Assert.Equal(SyncUtils.STATUS_ON_NEED_INTERNET, SyncUtils.DetermineCurrentState());
                 app.Do("network on");
-                Assert.Equal(7, After(8));
+                Assert.Equal(SyncUtils.STATUS_SIGN_IN, After(8));
                 Assert.Equal("", Preferences.Get("sync-token", ""));
             }
         }
