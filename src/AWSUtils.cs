@@ -151,8 +151,8 @@ namespace Inventory
 			try
 			{
 				// The in-memory map is checked first; otherwise the subscription ARN stored in
-				// preferences is used. The map entry and stored ARN
-				// are removed only after SNS accepts the call.
+				// preferences is used. The map entry and stored ARN are removed only after SNS
+				// accepts the call.
 				var inSubMap = topicToSubArnMap != null && topicToSubArnMap.ContainsKey(topicName);
 				var subPrefsKey = $"sns-subscription-arn_{topicName}";
 				if (inSubMap || Preferences.ContainsKey(subPrefsKey))
@@ -161,8 +161,7 @@ namespace Inventory
 					await SnsClient.UnsubscribeAsync(subscriptionArn);
 					topicToSubArnMap?.Remove(topicName);
 					// Clear the stored subscription ARN
-					var prefsKey = $"sns-subscription-arn_{topicName}";
-					Preferences.Remove(prefsKey);
+					Preferences.Remove(subPrefsKey);
 				}
 
 				var inTopicMap = topicToArnMap != null && topicToArnMap.ContainsKey(topicName);
@@ -173,8 +172,7 @@ namespace Inventory
 					await SnsClient.DeleteTopicAsync(snsTopicArn);
 					topicToArnMap?.Remove(topicName);
 					// Clear the stored SNS topic ARN
-					var prefsKey = "sns-topic-arn_" + topicName;
-					Preferences.Remove(prefsKey);
+					Preferences.Remove(topicPrefsKey);
 				}
 			}
 			catch (Amazon.Runtime.AmazonServiceException amzEx)
