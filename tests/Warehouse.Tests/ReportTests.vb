@@ -38,7 +38,7 @@ Public Class ReportTests
     End Function
 
     <Fact>
-    Public Sub IncomingReportShowsTheLinesWithTheirPriceAndFiltersBySupplier()
+    Public Sub J26_IncomingReportShowsTheLinesWithTheirPriceAndFiltersBySupplier()
         Run(Sub()
                 Prepare()
                 Dim f = Main.frminrepo
@@ -52,7 +52,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub OutgoingReportFiltersByReceiverAndPrintsOneVoucher()
+    Public Sub J27_OutgoingReportFiltersByReceiverAndPrintsOneVoucher()
         Run(Sub()
                 Prepare()
                 Dim f = Main.frmoutrepo
@@ -72,7 +72,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub ItemsReportListsEveryItemWithItsIncomingAndFiltersByWarehouse()
+    Public Sub J28_ItemsReportListsEveryItemWithItsIncomingAndFiltersByWarehouse()
         Run(Sub()
                 Prepare()
                 Dim f = Main.frmgoodrepo
@@ -87,7 +87,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub DamagedReportFiltersByItemAndPrintsOneVoucher()
+    Public Sub J29_DamagedReportFiltersByItemAndPrintsOneVoucher()
         Run(Sub()
                 Prepare()
                 Dim f = Main.badreport
@@ -106,7 +106,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub ReturnsVoucherReportFiltersByVoucher()
+    Public Sub J30_ReturnsVoucherReportFiltersByVoucher()
         Run(Sub()
                 Prepare()
                 Dim f = Main.rtnreport
@@ -119,7 +119,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub StockReportOpensTheStockViewerForTheChosenWarehouse()
+    Public Sub J31_StockReportOpensTheStockViewerForTheChosenWarehouse()
         Run(Sub()
                 Prepare()
                 Dim f = Main.invreport
@@ -140,7 +140,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub SuppliersReportFiltersByNationality()
+    Public Sub J32_SuppliersReportFiltersByNationality()
         Run(Sub()
                 Prepare()
                 Dim f = Main.suppreport
@@ -153,7 +153,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub ReceiversReportOpensTheViewerForTheChosenReceiver()
+    Public Sub J33_ReceiversReportOpensTheViewerForTheChosenReceiver()
         Run(Sub()
                 Prepare()
                 Dim f = Main.recevreport
@@ -172,7 +172,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub LimitsReportOpensOnTheMinimumAndFiltersByWarehouse()
+    Public Sub J34_LimitsReportOpensOnTheMinimumAndFiltersByWarehouse()
         Run(Sub()
                 Prepare()
                 Dim f = Main.Statistics
@@ -190,7 +190,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub TickerViewReportItemsOpenTheLimitsReportWithItsRows()
+    Public Sub J08_TickerViewReportItemsOpenTheLimitsReportWithItsRows()
         Run(Sub()
                 Prepare()
                 Main.Statistics.Visible = False
@@ -224,7 +224,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub ReturnsReportFiltersBySupplier()
+    Public Sub J35_ReturnsReportFiltersBySupplier()
         Run(Sub()
                 Prepare()
                 Dim f = Main.returnesreport
@@ -237,7 +237,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub ReceiversActivityFiltersByReceiver()
+    Public Sub J36_ReceiversActivityFiltersByReceiver()
         Run(Sub()
                 Prepare()
                 Dim f = Main.reactive
@@ -250,7 +250,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub SuppliersActivityFiltersByWarehouse()
+    Public Sub J37_SuppliersActivityFiltersByWarehouse()
         Run(Sub()
                 Prepare()
                 Dim f = Main.suppactive

@@ -68,7 +68,7 @@ Public Class SettingsTests
     End Function
 
     <Fact>
-    Public Sub ShowingTheWindowListsTheUsers()
+    Public Sub J44_ShowingTheWindowListsTheUsers()
         Run(Sub()
                 AddUser("lister")
                 ' Unbound, as the grid is when the window is first shown.
@@ -81,7 +81,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub AddUserWritesTheUserHisPrivRowAndTheLog()
+    Public Sub J40_AddUserWritesTheUserHisPrivRowAndTheLog()
         Run(Sub()
                 Sql("delete from Users where User_name='salma'") : Sql("delete from Priv where UserName='salma'")
                 Dim p = Open(0)
@@ -113,7 +113,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub PickFromTheGridThenEditPasswordAndType()
+    Public Sub J41_J42_PickFromTheGridThenEditPasswordAndType()
         Run(Sub()
                 AddUser("picked")
                 Dim p = Open(0)
@@ -136,7 +136,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub DeleteUserTakesHisPermissionsWithHim()
+    Public Sub J43_DeleteUserTakesHisPermissionsWithHim()
         Run(Sub()
                 AddUser("gone", "add_sup")
                 Dim p = Open(0)
@@ -153,7 +153,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub PermissionListShowsAndEdits()
+    Public Sub J45_J46_PermissionListShowsAndEdits()
         Run(Sub()
                 AddUser("lists", "add_sup", "del_rtn")
                 Dim p = Open(2)
@@ -203,7 +203,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub SavedPermissionsAreAppliedToTheButtonsAtSignIn()
+    Public Sub J47_SavedPermissionsAreAppliedToTheButtonsAtSignIn()
         Run(Sub()
                 AddUser("two", "del_bad")
                 Dim p = Open(2)
@@ -228,7 +228,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub RecolourOneWindowAndTheDefaultScheme()
+    Public Sub J48_J49_RecolourOneWindowAndTheDefaultScheme()
         Run(Sub()
                 Dim p = Open(3)
                 p.ComboBox6.SelectedIndex = 16
@@ -248,7 +248,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub SavedSchemeComesBackOnLoadAndAtSignIn()
+    Public Sub J50_J51_SavedSchemeComesBackOnLoadAndAtSignIn()
         Run(Sub()
                 AddUser("painter")
                 SignIn("painter", "pw")
@@ -279,7 +279,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub SoundsOnAndOff()
+    Public Sub J52_SoundsOnAndOff()
         Run(Sub()
                 Dim p = Open(1)
                 p.CheckBox1.Checked = True
@@ -291,7 +291,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub RefreshPeriodIsStoredAndKeptInMinutes()
+    Public Sub J53_RefreshPeriodIsStoredAndKeptInMinutes()
         Run(Sub()
                 AddUser("timer")
                 SignIn("timer", "pw")
@@ -307,7 +307,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub TickerSpeedMovesTheTickerThatManyPixels()
+    Public Sub J54_TickerSpeedMovesTheTickerThatManyPixels()
         Run(Sub()
                 Dim p = Open(1)
                 p.NumericUpDown2.Value = 9
@@ -318,7 +318,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub LogByDateAndUserAndToday()
+    Public Sub J55_J56_LogByDateAndUserAndToday()
         Run(Sub()
                 Sql("delete from flo")
                 Sql("insert into flo (user_name,msg_tpe,ddate,ttime,fname,descr) values ('ali',4,'2026-03-02 00:00:00','10:00:00','f','x'),('ali',5,'2026-03-02 00:00:00','10:01:00','f','x'),('huda',1,'2026-03-02 00:00:00','11:00:00','f','x'),('ali',1,'2026-03-05 00:00:00','09:00:00','f','x')")
@@ -340,7 +340,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub DeleteTodaysThenAllOperations()
+    Public Sub J57_J58_DeleteTodaysThenAllOperations()
         Run(Sub()
                 Sql("insert into flo (user_name,msg_tpe,ddate,ttime,fname,descr) values ('ali',4,'2026-03-02 00:00:00','10:00:00','f','x')")
                 Dim p = Open(4)
@@ -357,7 +357,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub DatabaseFolderAndPicturePickers()
+    Public Sub J59_J60_DatabaseFolderAndPicturePickers()
         Run(Sub()
                 Dim p = Open(1)
                 p.TextBox1.Text = ""
