@@ -20,7 +20,7 @@ Public Class MainWindowTests
     End Function
 
     <Fact>
-    Public Sub J01_StartUpShowsLoginWithMainWindowDisabledAndRegistersTheWindows()
+    Public Sub StartUpShowsLoginWithMainWindowDisabledAndRegistersTheWindows()
         Run(Sub()
                 Assert.False(StartEnabled)
                 Assert.True(StartLoginShown)
@@ -33,7 +33,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub J02_LoginWindowEnablesTheMainWindowOnlyForTheRightPassword()
+    Public Sub LoginWindowEnablesTheMainWindowOnlyForTheRightPassword()
         Run(Sub()
                 Main.Enabled = False
                 Dim bad = SignIn("admin", "wrong")
@@ -51,7 +51,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub J03_UserPanelSwitchesTheSignedInUser()
+    Public Sub UserPanelSwitchesTheSignedInUser()
         Run(Sub()
                 SignIn("admin", "admin")
                 AddUser("clerk")
@@ -70,7 +70,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub J04_PermissionsEnableOnlyTheGrantedButtons()
+    Public Sub PermissionsEnableOnlyTheGrantedButtons()
         Run(Sub()
                 AddUser("keeper", "add_sup", "edt_rec", "del_rtn")
                 SignIn("keeper", "pw")
@@ -104,7 +104,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub J05_SignInLoadsTheUsersColours()
+    Public Sub SignInLoadsTheUsersColours()
         Run(Sub()
                 AddUser("painter")
                 Sql("update Users set sback=replace(sback,'MediumBlue','Red'), sfore=replace(sfore,'Cyan','White') where User_name='painter'")
@@ -116,7 +116,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub J06_SignInLoadsTheAlertRefreshPeriodInMinutes()
+    Public Sub SignInLoadsTheAlertRefreshPeriodInMinutes()
         Run(Sub()
                 AddUser("slow")
                 Sql("update Users set BarRef=7 where User_name='slow'")
@@ -128,7 +128,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub J07_TickerListsItemsAgainstTheirSummedIncoming()
+    Public Sub TickerListsItemsAgainstTheirSummedIncoming()
         Run(Sub()
                 Sql("delete from items") : Sql("delete from Inv_Coming")
                 Sql("insert into items (item_id,name,mincount,maxcount,reorder) values ('1','nails',10,50,12),('2','bolts',10,50,12),('3','glue',10,50,12)")
@@ -154,7 +154,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub J08_TickerMenuJumpsAndOpensTheLimitsReport()
+    Public Sub TickerMenuJumpsAndOpensTheLimitsReport()
         Run(Sub()
                 SignIn("admin", "admin")
                 Main.Statistics.Visible = False
@@ -168,7 +168,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub J09_MessagesPanelListsLoggedOperations()
+    Public Sub MessagesPanelListsLoggedOperations()
         Run(Sub()
                 SignIn("admin", "admin")
                 Dim before As Integer = allmsg
@@ -186,7 +186,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub J10_J11_TemporaryLogoutHidesTheWindowUntilTheTrayLogin()
+    Public Sub TemporaryLogoutHidesTheWindowUntilTheTrayLogin()
         Run(Sub()
                 SignIn("admin", "admin")
                 Main.Button7.PerformClick()
@@ -209,7 +209,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub J13_MaximiseRestoreAndFullScreen()
+    Public Sub MaximiseRestoreAndFullScreen()
         Run(Sub()
                 SignIn("admin", "admin")
                 Main.btnmaxmize.PerformClick()
@@ -225,7 +225,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub J14_MenusDropDownAndToggleTheirWindows()
+    Public Sub MenusDropDownAndToggleTheirWindows()
         Run(Sub()
                 SignIn("admin", "admin")
                 Main.pnlstorage.Height = 0
@@ -253,7 +253,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub J15_AboutShowsTheSplashWithItsCloseButton()
+    Public Sub AboutShowsTheSplashWithItsCloseButton()
         Run(Sub()
                 SignIn("admin", "admin")
                 Main.Button24.PerformClick()

@@ -50,7 +50,7 @@ Public Class MasterDataTests
     End Function
 
     <Fact>
-    Public Sub J16_WarehousesAddEditDeleteAndList()
+    Public Sub WarehousesAddEditDeleteAndList()
         Run(Sub()
                 Prepare()
                 Sql("insert into Inventory (Inv_id,name) values ('W9','yard')")
@@ -76,7 +76,7 @@ Public Class MasterDataTests
     End Sub
 
     <Fact>
-    Public Sub J17_ItemsAddEditDeleteListAndReachTheTicker()
+    Public Sub ItemsAddEditDeleteListAndReachTheTicker()
         Run(Sub()
                 Prepare()
                 Sql("delete from Inv_Coming")
@@ -114,7 +114,7 @@ Public Class MasterDataTests
     End Sub
 
     <Fact>
-    Public Sub J18_SuppliersAddEditDeleteAndList()
+    Public Sub SuppliersAddEditDeleteAndList()
         Run(Sub()
                 Prepare()
                 Sql("insert into Supp_mast (Supp_id,name) values ('S9','zeta')")
@@ -138,7 +138,7 @@ Public Class MasterDataTests
     End Sub
 
     <Fact>
-    Public Sub J19_ReceiversAddEditDeleteAndList()
+    Public Sub ReceiversAddEditDeleteAndList()
         Run(Sub()
                 Prepare()
                 Sql("insert into Recivers (Rec_id,name) values ('R9','zaid')")
@@ -162,7 +162,7 @@ Public Class MasterDataTests
     End Sub
 
     <Fact>
-    Public Sub J20_UnitsAddEditDeleteAndList()
+    Public Sub UnitsAddEditDeleteAndList()
         Run(Sub()
                 Prepare()
                 Sql("insert into units (unt_name) values ('tin')")
@@ -183,7 +183,7 @@ Public Class MasterDataTests
     End Sub
 
     <Fact>
-    Public Sub J21_GroupsAddEditDeleteAndList()
+    Public Sub GroupsAddEditDeleteAndList()
         Run(Sub()
                 Prepare()
                 Sql("insert into item_groups (grp_name) values ('wood')")

@@ -38,7 +38,7 @@ Public Class ReportTests
     End Function
 
     <Fact>
-    Public Sub J26_IncomingReportShowsTheLinesWithTheirPriceAndFiltersBySupplier()
+    Public Sub IncomingReportShowsTheLinesWithTheirPriceAndFiltersBySupplier()
         Run(Sub()
                 Prepare()
                 Dim f = Main.frminrepo
@@ -52,10 +52,11 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub J27_OutgoingReportFiltersByReceiverAndPrintsOneVoucher()
+    Public Sub OutgoingReportFiltersByReceiverAndPrintsOneVoucher()
         Run(Sub()
                 Prepare()
                 Dim f = Main.frmoutrepo
+                f.ComboBox1.Text = "" : f.ComboBox2.Text = ""
                 Open(f, Main.Button12)
                 Assert.Equal("nails;bolts;glue", Shown(f.CrystalReportViewer1, "SubName"))
                 f.ComboBox2.Text = "sara"
@@ -72,7 +73,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub J28_ItemsReportListsEveryItemWithItsIncomingAndFiltersByWarehouse()
+    Public Sub ItemsReportListsEveryItemWithItsIncomingAndFiltersByWarehouse()
         Run(Sub()
                 Prepare()
                 Dim f = Main.frmgoodrepo
@@ -87,7 +88,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub J29_DamagedReportFiltersByItemAndPrintsOneVoucher()
+    Public Sub DamagedReportFiltersByItemAndPrintsOneVoucher()
         Run(Sub()
                 Prepare()
                 Dim f = Main.badreport
@@ -106,7 +107,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub J30_ReturnsVoucherReportFiltersByVoucher()
+    Public Sub ReturnsVoucherReportFiltersByVoucher()
         Run(Sub()
                 Prepare()
                 Dim f = Main.rtnreport
@@ -119,7 +120,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub J31_StockReportOpensTheStockViewerForTheChosenWarehouse()
+    Public Sub StockReportOpensTheStockViewerForTheChosenWarehouse()
         Run(Sub()
                 Prepare()
                 Dim f = Main.invreport
@@ -130,17 +131,17 @@ Public Class ReportTests
                 Dim s = Front(Of Stock)()
                 Assert.Equal("تقرير المخزن", s.Text)
                 Assert.Equal("bolts;glue;nails", Shown(s.CrystalReportViewer1, "اسم الصنف"))
-                s.Close()
+                s.Button1.PerformClick()
                 f.ComboBox1.Text = "south"
                 f.Button3.PerformClick()
                 s = Front(Of Stock)()
                 Assert.Equal("bolts;glue", Shown(s.CrystalReportViewer1, "اسم الصنف"))
-                s.Close()
+                s.Button1.PerformClick()
             End Sub)
     End Sub
 
     <Fact>
-    Public Sub J32_SuppliersReportFiltersByNationality()
+    Public Sub SuppliersReportFiltersByNationality()
         Run(Sub()
                 Prepare()
                 Dim f = Main.suppreport
@@ -153,7 +154,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub J33_ReceiversReportOpensTheViewerForTheChosenReceiver()
+    Public Sub ReceiversReportOpensTheViewerForTheChosenReceiver()
         Run(Sub()
                 Prepare()
                 Dim f = Main.recevreport
@@ -162,17 +163,17 @@ Public Class ReportTests
                 f.Button3.PerformClick()
                 Dim s = Front(Of Stock)()
                 Assert.Equal("omar;sara", Shown(s.CrystalReportViewer1, "الاسم"))
-                s.Close()
+                s.Button1.PerformClick()
                 f.ComboBox1.Text = "sara"
                 f.Button3.PerformClick()
                 s = Front(Of Stock)()
                 Assert.Equal("sara", Shown(s.CrystalReportViewer1, "الاسم"))
-                s.Close()
+                s.Button1.PerformClick()
             End Sub)
     End Sub
 
     <Fact>
-    Public Sub J34_LimitsReportOpensOnTheMinimumAndFiltersByWarehouse()
+    Public Sub LimitsReportOpensOnTheMinimumAndFiltersByWarehouse()
         Run(Sub()
                 Prepare()
                 Dim f = Main.Statistics
@@ -190,7 +191,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub J08_TickerViewReportItemsOpenTheLimitsReportWithItsRows()
+    Public Sub TickerViewReportItemsOpenTheLimitsReportWithItsRows()
         Run(Sub()
                 Prepare()
                 Main.Statistics.Visible = False
@@ -224,7 +225,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub J35_ReturnsReportFiltersBySupplier()
+    Public Sub ReturnsReportFiltersBySupplier()
         Run(Sub()
                 Prepare()
                 Dim f = Main.returnesreport
@@ -237,7 +238,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub J36_ReceiversActivityFiltersByReceiver()
+    Public Sub ReceiversActivityFiltersByReceiver()
         Run(Sub()
                 Prepare()
                 Dim f = Main.reactive
@@ -250,7 +251,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub J37_SuppliersActivityFiltersByWarehouse()
+    Public Sub SuppliersActivityFiltersByWarehouse()
         Run(Sub()
                 Prepare()
                 Dim f = Main.suppactive

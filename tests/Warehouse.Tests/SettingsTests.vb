@@ -68,7 +68,7 @@ Public Class SettingsTests
     End Function
 
     <Fact>
-    Public Sub J44_ShowingTheWindowListsTheUsers()
+    Public Sub ShowingTheWindowListsTheUsers()
         Run(Sub()
                 AddUser("lister")
                 ' Unbound, as the grid is when the window is first shown.
@@ -81,7 +81,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub J40_AddUserWritesTheUserHisPrivRowAndTheLog()
+    Public Sub AddUserWritesTheUserHisPrivRowAndTheLog()
         Run(Sub()
                 Sql("delete from Users where User_name='salma'") : Sql("delete from Priv where UserName='salma'")
                 Dim p = Open(0)
@@ -113,7 +113,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub J41_J42_PickFromTheGridThenEditPasswordAndType()
+    Public Sub PickFromTheGridThenEditPasswordAndType()
         Run(Sub()
                 AddUser("picked")
                 Dim p = Open(0)
@@ -136,7 +136,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub J43_DeleteUserTakesHisPermissionsWithHim()
+    Public Sub DeleteUserTakesHisPermissionsWithHim()
         Run(Sub()
                 AddUser("gone", "add_sup")
                 Dim p = Open(0)
@@ -153,7 +153,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub J45_J46_PermissionListShowsAndEdits()
+    Public Sub PermissionListShowsAndEdits()
         Run(Sub()
                 AddUser("lists", "add_sup", "del_rtn")
                 Dim p = Open(2)
@@ -203,7 +203,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub J47_SavedPermissionsAreAppliedToTheButtonsAtSignIn()
+    Public Sub SavedPermissionsAreAppliedToTheButtonsAtSignIn()
         Run(Sub()
                 AddUser("two", "del_bad")
                 Dim p = Open(2)
@@ -228,7 +228,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub J48_J49_RecolourOneWindowAndTheDefaultScheme()
+    Public Sub RecolourOneWindowAndTheDefaultScheme()
         Run(Sub()
                 Dim p = Open(3)
                 p.ComboBox6.SelectedIndex = 16
@@ -248,7 +248,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub J50_J51_SavedSchemeComesBackOnLoadAndAtSignIn()
+    Public Sub SavedSchemeComesBackOnLoadAndAtSignIn()
         Run(Sub()
                 AddUser("painter")
                 SignIn("painter", "pw")
@@ -279,7 +279,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub J52_SoundsOnAndOff()
+    Public Sub SoundsOnAndOff()
         Run(Sub()
                 Dim p = Open(1)
                 p.CheckBox1.Checked = True
@@ -291,7 +291,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub J53_RefreshPeriodIsStoredAndKeptInMinutes()
+    Public Sub RefreshPeriodIsStoredAndKeptInMinutes()
         Run(Sub()
                 AddUser("timer")
                 SignIn("timer", "pw")
@@ -307,7 +307,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub J54_TickerSpeedMovesTheTickerThatManyPixels()
+    Public Sub TickerSpeedMovesTheTickerThatManyPixels()
         Run(Sub()
                 Dim p = Open(1)
                 p.NumericUpDown2.Value = 9
@@ -318,7 +318,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub J55_J56_LogByDateAndUserAndToday()
+    Public Sub LogByDateAndUserAndToday()
         Run(Sub()
                 Sql("delete from flo")
                 Sql("insert into flo (user_name,msg_tpe,ddate,ttime,fname,descr) values ('ali',4,'2026-03-02 00:00:00','10:00:00','f','x'),('ali',5,'2026-03-02 00:00:00','10:01:00','f','x'),('huda',1,'2026-03-02 00:00:00','11:00:00','f','x'),('ali',1,'2026-03-05 00:00:00','09:00:00','f','x')")
@@ -340,8 +340,9 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub J57_J58_DeleteTodaysThenAllOperations()
+    Public Sub DeleteTodaysThenAllOperations()
         Run(Sub()
+                Sql("delete from flo")
                 Sql("insert into flo (user_name,msg_tpe,ddate,ttime,fname,descr) values ('ali',4,'2026-03-02 00:00:00','10:00:00','f','x')")
                 Dim p = Open(4)
                 Answer(Sub() p.Button13.PerformClick(), DialogResult.No)
@@ -357,7 +358,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub J59_J60_DatabaseFolderAndPicturePickers()
+    Public Sub DatabaseFolderAndPicturePickers()
         Run(Sub()
                 Dim p = Open(1)
                 p.TextBox1.Text = ""

@@ -64,7 +64,7 @@ Public Class VoucherTests
     End Function
 
     <Fact>
-    Public Sub J22_IncomingVoucherOfTwoLinesFeedsTheTickerAndTheStockReport()
+    Public Sub IncomingVoucherOfTwoLinesFeedsTheTickerAndTheStockReport()
         Run(Sub()
                 Prepare()
                 Sql("delete from Inv_Coming")
@@ -104,7 +104,7 @@ Public Class VoucherTests
     End Sub
 
     <Fact>
-    Public Sub J23_J39_OutgoingVoucherIsEnteredEditedDeletedAndPrinted()
+    Public Sub OutgoingVoucherIsEnteredEditedDeletedAndPrinted()
         Run(Sub()
                 Prepare()
                 Sql("delete from Inv_Going")
@@ -141,7 +141,7 @@ Public Class VoucherTests
     End Sub
 
     <Fact>
-    Public Sub J24_J39_DamagedGoodsVoucherIsEnteredEditedDeletedAndPrinted()
+    Public Sub DamagedGoodsVoucherIsEnteredEditedDeletedAndPrinted()
         Run(Sub()
                 Prepare()
                 Sql("delete from inv_bad")
@@ -173,7 +173,7 @@ Public Class VoucherTests
     End Sub
 
     <Fact>
-    Public Sub J25_ReturnVoucherIsEnteredEditedAndDeleted()
+    Public Sub ReturnVoucherIsEnteredEditedAndDeleted()
         Run(Sub()
                 Prepare()
                 Sql("delete from Inv_Return")
