@@ -34,14 +34,16 @@ Public Class combocolor
         e.DrawBackground()
         e.DrawFocusRectangle()
 
-        If e.State = DrawItemState.Selected Then
+        If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
             b = Brushes.White
         Else
             b = Brushes.Black
         End If
 
-        e.Graphics.DrawRectangle(New Pen(c), rect)
-        e.Graphics.FillRectangle(New SolidBrush(c), rect)
+        Using p As New Pen(c), sb As New SolidBrush(c)
+            e.Graphics.DrawRectangle(p, rect)
+            e.Graphics.FillRectangle(sb, rect)
+        End Using
 
         ' Growing by 1 on each side puts the black outline just outside the fill.
         rect.Inflate(1, 1)
@@ -63,16 +65,18 @@ Public Class combocolor
         rect = New Rectangle(2, Bounds.Top + 2, Bounds.Height, Bounds.Height - 4)
 
         ' Drawing through CreateGraphics is not kept, so the next repaint erases it.
-        CreateGraphics.DrawRectangle(New Pen(c), rect)
-        CreateGraphics.FillRectangle(New SolidBrush(c), rect)
+        Using g As Graphics = CreateGraphics(), p As New Pen(c), sb As New SolidBrush(c)
+            g.DrawRectangle(p, rect)
+            g.FillRectangle(sb, rect)
 
-        rect.Inflate(1, 1)
-        CreateGraphics.DrawRectangle(Pens.Black, rect)
+            rect.Inflate(1, 1)
+            g.DrawRectangle(Pens.Black, rect)
 
-        CreateGraphics.DrawString(c.Name, Font, _
-              New SolidBrush(c), Bounds.Height + 5, _
-              (Bounds.Height - Font.Height) \ 2 + _
-              Bounds.Top)
+            g.DrawString(c.Name, Font, _
+                  sb, Bounds.Height + 5, _
+                  (Bounds.Height - Font.Height) \ 2 + _
+                  Bounds.Top)
+        End Using
     End Sub
 End Class
 End Namespace
