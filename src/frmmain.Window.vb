@@ -118,8 +118,10 @@ Partial Public Class frmmain
             btnusername.Text = mycode.usern
         Catch ex As OleDbException
             MessageBox.Show(ex.Message)
+        Finally
+            If conn IsNot Nothing Then conn.Close()
         End Try
-        ' Runs even when the query failed. An exception skips conn.Close above.
+        ' Runs even when the query failed. The connection is closed in every case.
         refreshbar()
     End Sub
 
@@ -147,6 +149,8 @@ Partial Public Class frmmain
             Me.Refresh.Interval = refi * 1000 * 60
         Catch ex As OleDbException
             MessageBox.Show(ex.Message)
+        Finally
+            If conn IsNot Nothing Then conn.Close()
         End Try
     End Sub
 
