@@ -63,6 +63,7 @@ Partial Public Class frmmain
                 conn.Close()
             Next
         Catch ex As OleDbException
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
     ''' <summary>
@@ -272,7 +273,7 @@ Partial Public Class frmmain
     ''' </summary>
     Sub getformsname()
 
-        Dim y As Integer = allforms.GetLength(0)
+        Dim y As Integer = allforms.GetLength(1) - 1
         On Error Resume Next
         Dim c As Integer
         For c = 0 To y
