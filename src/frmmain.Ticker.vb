@@ -66,6 +66,7 @@ Partial Public Class frmmain
                 conn.Close()
                 btnusername.Text = usern
             Catch ex As OleDbException
+                conn.Close()
                 MessageBox.Show(ex.Message)
 
             End Try
@@ -506,7 +507,10 @@ Partial Public Class frmmain
                 conn.Close()
             Next
         Catch ex As OleDbException
-
+            conn.Close()
+            Refresh.Enabled = False
+            MessageBox.Show(ex.Message)
+            Refresh.Enabled = True
         End Try
 
 
