@@ -108,6 +108,8 @@ Partial Public Class frmpro
             conn.Close()
         Catch ex As OleDbException
             MessageBox.Show(ex.Message)
+        Finally
+            conn.Close()
         End Try
     End Sub
 
@@ -126,8 +128,10 @@ Partial Public Class frmpro
         If openFileDialog1.ShowDialog() = _
            System.Windows.Forms.DialogResult.OK Then
             ' Image.FromFile keeps the file open for as long as the image is in use.
+            Dim oldImage As System.Drawing.Image = PictureBox1.Image
             PictureBox1.Image = _
            System.Drawing.Image.FromFile(openFileDialog1.FileName)
+            If oldImage IsNot Nothing Then oldImage.Dispose()
         End If
 
     End Sub
@@ -200,6 +204,7 @@ Partial Public Class frmpro
             End If
             conn.Close()
         Catch ex As Exception
+            conn.Close()
             warning("خطأ فى الاتصال بقاعدة البيانات", msgtype.iformation_, "", False, 7, "فورم المخازن")
 
         End Try
@@ -246,7 +251,8 @@ Partial Public Class frmpro
             conn.Close()
             DataGridView2.ForeColor = Drawing.Color.Black
         Catch ex As Exception
-
+            conn.Close()
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
     ''' <summary>
@@ -264,6 +270,8 @@ Partial Public Class frmpro
             Dim CMD As New OleDbCommand(ccc, conn)
             CMD.Parameters.AddWithValue("?", Trim(ComboBox3.Text))
             Dim reader As OleDbDataReader = CMD.ExecuteReader
+            ' Cleared for every selection, so a user with no Priv row shows an empty list.
+            lstsome.Items.Clear()
             If reader.HasRows = True Then
                 reader.Read()
 
@@ -309,9 +317,6 @@ Partial Public Class frmpro
                 Dim add_rtn As Boolean = reader.GetValue(28)
                 Dim edt_rtn As Boolean = reader.GetValue(29)
                 Dim del_rtn As Boolean = reader.GetValue(30)
-                ' Cleared only when the user has a Priv row. Otherwise the list keeps the entries
-                ' shown for the previously selected user.
-                lstsome.Items.Clear()
                 If add_sup = True Then
 
                     lstsome.Items.Add("اضافة مورد")
@@ -455,7 +460,7 @@ Partial Public Class frmpro
     Private Sub Button15_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button15.Click
         Dim frm As System.Windows.Forms.Form
         Dim i As Integer
-        For i = 0 To frmmain.allforms.GetLength(0) - 1
+        For i = 0 To frmmain.allforms.GetLength(1) - 1
             frm = Control.FromHandle(frmmain.allforms(0, i))
             If i = 0 Then
                 With frm
@@ -506,17 +511,18 @@ Partial Public Class frmpro
         Dim i, k As Integer
         Dim skin() As Object
         Dim skin2() As Object
-        k = frmmain.allforms.GetLength(0)
+        k = frmmain.allforms.GetLength(1)
         ' Splitting on "$" gives one entry per saved form plus an empty last entry from the
-        ' trailing separator. For example, "Black$Cyan$" gives "Black", "Cyan" and "". Index i
-        ' must exist in both arrays for every form, so a saved string with fewer entries than
-        ' allforms throws here, outside the Try.
+        ' trailing separator. For example, "Black$Cyan$" gives "Black", "Cyan" and "". A form
+        ' with no saved entry in either array keeps its current colours.
         skin = TextBox9.Text.Split("$")
         skin2 = TextBox10.Text.Split("$")
         For i = 0 To k - 1
-            Control.FromHandle(frmmain.allforms(0, i)).BackColor = Color.FromName(skin(i))
+            If i < skin.Length AndAlso i < skin2.Length AndAlso CStr(skin(i)) <> "" AndAlso CStr(skin2(i)) <> "" Then
+                Control.FromHandle(frmmain.allforms(0, i)).BackColor = Color.FromName(skin(i))
 
-            Control.FromHandle(frmmain.allforms(0, i)).ForeColor = Color.FromName(skin2(i))
+                Control.FromHandle(frmmain.allforms(0, i)).ForeColor = Color.FromName(skin2(i))
+            End If
 
 
         Next
@@ -527,7 +533,7 @@ Partial Public Class frmpro
         Dim i As Integer
         TextBox9.Text = ""
         TextBox10.Text = ""
-        For i = 0 To frmmain.allforms.GetLength(0) - 1
+        For i = 0 To frmmain.allforms.GetLength(1) - 1
             frm = Control.FromHandle(frmmain.allforms(0, i))
 
             ' Colour names are joined with a trailing "$", one per allforms entry in index order.
