@@ -143,10 +143,10 @@ Partial Public Class frmpro
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
         Dim in1 As Integer
         For in1 = 0 To lstall.SelectedItems.Count - 1 Step 1
-            ' FindString matches by prefix and ignores case, so an entry is skipped when lstsome
-            ' already holds any item starting with its text. For example, "Item" is not added if
-            ' "item 2" is present. CType requires the selected items to be strings.
-            If lstsome.FindString(CType(lstall.SelectedItems(in1), String)) = -1 Then
+            ' FindStringExact matches the whole text and ignores case, so an entry is skipped when
+            ' lstsome already holds an item with the same text. For example, "Item" is not added if
+            ' "item" is present. CType requires the selected items to be strings.
+            If lstsome.FindStringExact(CType(lstall.SelectedItems(in1), String)) = -1 Then
                 lstsome.Items.Add(lstall.SelectedItems(in1))
             End If
         Next in1
@@ -157,7 +157,9 @@ Partial Public Class frmpro
         ss.Filter = "JPEG Files|*.jpg|Bitmap Files|*.bmp|Gif Files|*.gif"
         If ss.ShowDialog() = Windows.Forms.DialogResult.OK Then
             ' Image.FromFile keeps the file open while the image is in use.
+            Dim oldImage As Image = PictureBox1.Image
             PictureBox1.Image = Image.FromFile(ss.FileName)
+            If oldImage IsNot Nothing Then oldImage.Dispose()
         End If
     End Sub
 
