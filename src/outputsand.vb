@@ -168,6 +168,7 @@ Partial Public Class outputsand
             End If
 
         Catch ex As OleDb.OleDbException
+            If conn IsNot Nothing Then conn.Close()
             MessageBox.Show(ex.Message)
 
         End Try
@@ -234,7 +235,8 @@ Partial Public Class outputsand
         If mov Then
             ' The new width and height are the cursor's distance from the form's Left and Top.
             ' Example: Left 10 and cursor X 610 give a width of 600.
-            Me.Bounds = New Rectangle(Me.Left, Me.Top, (Cursor.Position.X - Me.Left), (Cursor.Position.Y - Me.Top))
+            Dim p As Point = frmmain.PointToClient(Cursor.Position)
+            Me.Bounds = New Rectangle(Me.Left, Me.Top, (p.X - Me.Left), (p.Y - Me.Top))
             Me.Refresh()
 
         End If
