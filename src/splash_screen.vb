@@ -26,7 +26,9 @@ Public Class splash_screen
     End Sub
 
     Private Sub splash_screen_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
-        e.Graphics.DrawImage(My.Resources.propaganda5, 0, 0, Me.Width, Me.Height)
+        Using img As System.Drawing.Image = My.Resources.propaganda5
+            e.Graphics.DrawImage(img, 0, 0, Me.Width, Me.Height)
+        End Using
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
