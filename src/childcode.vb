@@ -75,6 +75,7 @@ Public Module childcode
             conn.Close()
             grid.DataSource = ds.Tables(table)
         Catch ex As OleDbException
+            conn.Close()
             MessageBox.Show(ex.Message)
         End Try
     End Sub
@@ -87,6 +88,7 @@ Public Module childcode
             conn.Close()
             Return True
         Catch ex As OleDbException
+            conn.Close()
             MessageBox.Show(ex.Message)
             Return False
         End Try
@@ -113,6 +115,7 @@ Public Module childcode
             conn.Close()
             Return need(Not there, box, text, title)
         Catch ex As OleDbException
+            conn.Close()
             MessageBox.Show(ex.Message)
             Return False
         End Try
@@ -146,6 +149,7 @@ Public Module childcode
             bindlist(grp, ds.Tables("groups"), "grp_name", "grp_name")
             bindlist(unit, ds.Tables("units"), "unt_name", "unt_name")
         Catch ex As OleDbException
+            conn.Close()
             MessageBox.Show(ex.Message)
         End Try
     End Sub
@@ -194,6 +198,7 @@ Public Module childcode
             conn.Close()
             Return True
         Catch ex As OleDbException
+            conn.Close()
             MessageBox.Show(ex.Message)
             Return False
         End Try
@@ -215,6 +220,7 @@ Public Module childcode
             End If
             conn.Close()
         Catch ex As OleDbException
+            conn.Close()
             MessageBox.Show(ex.Message)
         End Try
     End Sub

@@ -34,6 +34,7 @@ Public Class frmgoods
             End While
             conn.Close()
         Catch ex As OleDbException
+            conn.Close()
             MessageBox.Show(ex.Message)
         End Try
     End Sub

@@ -40,6 +40,7 @@ Public Class frmlogin
                 TextBox2.Text = ""
             End If
         Catch ex As OleDbException
+            conn.Close()
             MessageBox.Show(ex.Message)
         End Try
     End Sub

@@ -63,6 +63,7 @@ Partial Public Class frmmain
                 conn.Close()
             Next
         Catch ex As OleDbException
+            conn.Close()
             MessageBox.Show(ex.Message)
         End Try
     End Sub
@@ -334,6 +335,7 @@ Partial Public Class frmmain
             co.ExecuteNonQuery()
             conn.Close()
         Catch ex As OleDbException
+            conn.Close()
             MessageBox.Show(ex.Message)
         End Try
 

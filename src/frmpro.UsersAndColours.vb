@@ -45,6 +45,7 @@ Partial Public Class frmpro
                         fillgrid()
                         fillusers()
                     Catch ex As OleDbException
+                        conn.Close()
                         MessageBox.Show(ex.Message)
                     End Try
                 End If
@@ -71,6 +72,7 @@ Partial Public Class frmpro
             conn.Close()
             checkthere = True
         Catch ex As OleDbException
+            conn.Close()
             MessageBox.Show(ex.Message)
         End Try
     End Function
@@ -181,6 +183,7 @@ err:
                     Button17.Enabled = False
                     TextBox3.Enabled = True
                 Catch ex As OleDbException
+                    conn.Close()
                     MessageBox.Show(ex.Message)
                 End Try
             Else
@@ -220,6 +223,7 @@ err:
                 Button17.Enabled = False
                 TextBox3.Enabled = True
             Catch ex As OleDbException
+                conn.Close()
                 MessageBox.Show(ex.Message)
             End Try
         Else
@@ -262,6 +266,7 @@ err:
                 conn.Close()
             End If
         Catch ex As OleDbException
+            conn.Close()
             MessageBox.Show(ex.Message)
         End Try
     End Sub
@@ -295,6 +300,7 @@ err:
                 conn.Close()
             End If
         Catch ex As OleDbException
+            conn.Close()
             MessageBox.Show(ex.Message)
         End Try
     End Sub
@@ -328,6 +334,7 @@ err:
             DataGridView3.DataMember = "flo"
             conn.Close()
         Catch ex As OleDbException
+            conn.Close()
             MessageBox.Show(ex.Message)
         End Try
     End Sub
@@ -350,6 +357,7 @@ err:
 
             End If
         Catch ex As OleDbException
+            conn.Close()
             MessageBox.Show(ex.Message)
         End Try
     End Sub
@@ -373,6 +381,7 @@ err:
 
             End If
         Catch ex As OleDbException
+            conn.Close()
             MessageBox.Show(ex.Message)
         End Try
     End Sub
@@ -390,6 +399,7 @@ err:
 
             frmmain.Refresh.Interval = refi * 1000 * 60
         Catch ex As OleDbException
+            conn.Close()
         End Try
     End Sub
 

@@ -184,6 +184,7 @@ Partial Public Class frmpro
             End If
 
         Catch ex As OleDbException
+            conn.Close()
             MessageBox.Show(ex.Message)
         End Try
     End Sub
@@ -422,6 +423,7 @@ Partial Public Class frmpro
 
             conn.Close()
         Catch ex As OleDbException
+            conn.Close()
             MessageBox.Show(ex.Message)
         End Try
     End Sub
@@ -506,6 +508,7 @@ Partial Public Class frmpro
 
             conn.Close()
         Catch ex As OleDbException
+            conn.Close()
             MessageBox.Show(ex.Message)
         End Try
         Dim i, k As Integer
@@ -558,6 +561,7 @@ Partial Public Class frmpro
             cmd.ExecuteNonQuery()
             conn.Close()
         Catch ex As OleDbException
+            conn.Close()
             MessageBox.Show(ex.Message)
         End Try
     End Sub

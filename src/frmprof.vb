@@ -254,6 +254,7 @@ Partial Public Class frmpro
             com.ExecuteNonQuery()
             conn.Close()
         Catch ex As OleDbException
+            conn.Close()
             MessageBox.Show(ex.Message)
         End Try
     End Sub

@@ -85,6 +85,7 @@ Public Module mycode
             cmd.ExecuteNonQuery()
             If Not wasopen Then conn.Close()
         Catch ex As OleDbException
+            If Not wasopen Then conn.Close()
         End Try
         Dim line As New ListViewItem(msg, CInt(kind))
         line.SubItems.AddRange(New String() {usern, Now.ToShortDateString(), t, formname, details})

@@ -37,6 +37,7 @@ Public Module repcode
             End While
             conn.Close()
         Catch ex As OleDbException
+            conn.Close()
             MessageBox.Show(ex.Message)
         End Try
         cb.Text = t
@@ -87,6 +88,7 @@ Public Module repcode
             report.SetDataSource(ds)
             viewer.ReportSource = report
         Catch ex As OleDbException
+            conn.Close()
             MessageBox.Show(ex.Message)
         End Try
     End Sub
