@@ -400,6 +400,7 @@ err:
             frmmain.Refresh.Interval = refi * 1000 * 60
         Catch ex As OleDbException
             conn.Close()
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
