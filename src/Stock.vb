@@ -78,7 +78,8 @@ Public Class Stock
     Private Sub Button2_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button2.MouseMove
         If mov = True Then
             ' Left 10 and cursor X 610 give a width of 600.
-            Me.Bounds = New Rectangle(Me.Left, Me.Top, Cursor.Position.X - Me.Left, Cursor.Position.Y - Me.Top)
+            Dim p As Point = frmmain.PointToClient(Cursor.Position)
+            Me.Bounds = New Rectangle(Me.Left, Me.Top, p.X - Me.Left, p.Y - Me.Top)
             Me.Refresh()
         End If
     End Sub

@@ -10,10 +10,10 @@ Public Module childcode
     ''' <summary>
     ''' Makes bar, closer and sizer the title bar of f: dragging bar moves f, dragging sizer resizes
     ''' it, closer hides it, a double click on bar puts it back, and bar shows f's title. A voucher
-    ''' window goes back to the top left at 640x480 and sizes to the cursor's screen position; the
-    ''' others go back to the middle and size to its position in the main window. A report window
-    ''' (first, its first size, given; voucher True) fills the area below the toolbar instead, or
-    ''' goes back to first when it already does.
+    ''' window goes back to the top left at 640x480, the others to the middle; each sizes to the
+    ''' cursor's position in the main window. A report window (first, its first size, given;
+    ''' voucher True) fills the area below the toolbar instead, or goes back to first when it
+    ''' already does.
     ''' </summary>
     Public Sub titlebar(ByVal f As Form, ByVal bar As Panel, ByVal closer As Button, ByVal sizer As Button, ByVal voucher As Boolean, Optional ByVal first As Size = Nothing)
         Dim mov As Boolean = False
@@ -22,11 +22,7 @@ Public Module childcode
         AddHandler sizer.MouseDown, Sub(s, e) mov = True
         AddHandler sizer.MouseMove, Sub(s, e)
                                         If mov = False Then Exit Sub
-                                        If voucher Then
-                                            f.Bounds = New Rectangle(f.Left, f.Top, Cursor.Position.X - f.Left, Cursor.Position.Y - f.Top)
-                                        Else
-                                            f.Bounds = New Rectangle(f.Left, f.Top, Cursor.Position.X - frmmain.Left - f.Left, Cursor.Position.Y - frmmain.Top - f.Top)
-                                        End If
+                                        f.Bounds = New Rectangle(f.Left, f.Top, Cursor.Position.X - frmmain.Left - f.Left, Cursor.Position.Y - frmmain.Top - f.Top)
                                         f.Refresh()
                                     End Sub
         AddHandler sizer.MouseUp, Sub(s, e) mov = False
