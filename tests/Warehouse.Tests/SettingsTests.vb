@@ -244,6 +244,14 @@ Public Class SettingsTests
                 Assert.Equal("Yellow", Main.ForeColor.Name)
                 Assert.Equal("Black", Main.frminventory.BackColor.Name)
                 Assert.Equal("Cyan", Main.frmpro.ForeColor.Name)
+                ' The highlighted colour's name is written in white, also while the list has the focus.
+                Using b As New Bitmap(200, 20), g = Graphics.FromImage(b)
+                    GetType(ComboBox).GetMethod("OnDrawItem", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(p.Combocolor1,
+                        {New DrawItemEventArgs(g, p.Combocolor1.Font, New Rectangle(0, 0, 200, 20), 0, DrawItemState.Selected Or DrawItemState.Focus)})
+                    Dim text = From x In Enumerable.Range(25, 170) From y In Enumerable.Range(2, 16) Let c = b.GetPixel(x, y) Select CInt(c.R) + c.G + c.B
+                    Assert.True(text.Max() > 700)
+                    Assert.True(text.Min() > 300)
+                End Using
             End Sub)
     End Sub
 

@@ -136,6 +136,15 @@ Public Class VoucherTests
                 Assert.Equal(1, grid.Rows.Count)
                 Assert.Equal("glue", grid.Rows(0).Cells("Item_name").Value)
                 Assert.Equal(8, CInt(grid.Rows(0).Cells("quant").Value))
+                ' Its corner button sizes it to the cursor, also while the main window stands away from the screen's corner.
+                Dim whole = Main.Bounds
+                Main.Bounds = New Rectangle(20, 20, 900, 700)
+                Cursor.Position = Main.PointToScreen(New Point(sand.Left + 300, sand.Top + 200))
+                For Each name In {"OnMouseDown", "OnMouseMove", "OnMouseUp"}
+                    GetType(Control).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(sand.Button2, {New MouseEventArgs(MouseButtons.Left, 0, 0, 0, 0)})
+                Next
+                Main.Bounds = whole
+                Assert.Equal(New Size(300, 200), sand.Size)
                 sand.Close()
             End Sub)
     End Sub
