@@ -136,13 +136,14 @@ namespace Inventory
 
 			// The order matters. BillMast copies GoodsMast values that are set in the step before
 			// it, such as NoMastId, BillNo and AcHeadId. ItRef_F must get its ItRefMastId before
-			// the ItRefDet rows are rebuilt from it.
+			// the ItRefDet rows are rebuilt from it. GoodsAdd's TotItem counts
+			// the rebuilt ItRefDet rows.
 			setdatatoGoodsMast(myGoodsMastRow, entry);			
 			setdatatoBillmastfromGoodsMast(myGoodsMastRow, myBillmastRow, entry);
-			setdatatoGoodsAdd(stkJournalDS.Tables["GoodsAdd"], myGoodsMastRow, stkJournalDS.Tables["ItRefDet"]);
 			setDataToItRef_F(stkJournalDS, strLocID, strPhid);
 			setdatatoItRefMast(stkJournalDS.Tables["ItRefMast"], myGoodsMastRow);
 			setdatatoItRefDet(stkJournalDS, myGoodsMastRow, entry);
+			setdatatoGoodsAdd(stkJournalDS.Tables["GoodsAdd"], myGoodsMastRow, stkJournalDS.Tables["ItRefDet"]);
 			setdatatoBillAdd(stkJournalDS.Tables["BillAdd"], myBillmastRow);
 		}
 			
@@ -210,9 +211,8 @@ namespace Inventory
 			myNewGoodsAddRow["AcHeadId"]	= myGoodsMastRow["AcHeadId"];
 			myNewGoodsAddRow["AcSubId"]		= myGoodsMastRow["AcSubId"];
 			
-			// TotItem counts the ItRefDet rows that have a non-null ItmastId. Here that table
-			// still holds the rows from before the rebuild in setdatatoItRefDet, so the count
-			// reflects those rows.
+			// TotItem counts the ItRefDet rows that have a non-null ItmastId, as rebuilt by
+			// setdatatoItRefDet.
 			object itemCnt = dtbItRefDet.Compute("Count(ItmastId)", "1=1");
 			myNewGoodsAddRow["TotItem"]		= itemCnt == DBNull.Value ? 0 : decimal.Parse(itemCnt.ToString());
 		}
