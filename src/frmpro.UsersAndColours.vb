@@ -145,11 +145,11 @@ Partial Public Class frmpro
     Private Sub DataGridView2_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGridView2.DoubleClick
         On Error GoTo err
         If dsetu.Tables("users").Rows.Count > 0 Then
-            If Not IsDBNull(dsetu.Tables("users").Rows(DataGridView2.CurrentRow.Index).Item(0)) Then
-                TextBox3.Text = dsetu.Tables("users").Rows(DataGridView2.CurrentRow.Index).Item(0)
+            If Not IsDBNull(DataGridView2.CurrentRow.Cells(0).Value) Then
+                TextBox3.Text = DataGridView2.CurrentRow.Cells(0).Value
             End If
-            If Not IsDBNull(dsetu.Tables("users").Rows(DataGridView2.CurrentRow.Index).Item(2)) Then
-                ComboBox1.Text = dsetu.Tables("users").Rows(DataGridView2.CurrentRow.Index).Item(2)
+            If Not IsDBNull(DataGridView2.CurrentRow.Cells(2).Value) Then
+                ComboBox1.Text = DataGridView2.CurrentRow.Cells(2).Value
             End If
             Button17.Enabled = True
             Button16.Enabled = True
@@ -246,14 +246,15 @@ err:
 
 
                 If ComboBox8.Text = "" Then
-                    strsql = "select a.user_name as [اسم المستخدم],meseg as [الاجراء],ttime as [الوقت],fname as [اسم الفورم] from flo a,err b where a.msg_tpe=b.Er_code and a.user_name=? and  a.ddate=#" & CDate(ComboBox7.Text) & "# order by a.ddate,a.user_name"
+                    strsql = "select a.user_name as [اسم المستخدم],meseg as [الاجراء],ttime as [الوقت],fname as [اسم الفورم] from flo a,err b where a.msg_tpe=b.Er_code and a.user_name=? and  a.ddate=? order by a.ddate,a.user_name"
                     uname = usern
                 Else
-                    strsql = "select a.user_name as [اسم المستخدم],meseg as [الاجراء],ttime as [الوقت],fname as [اسم الفورم] from flo a,err b where a.msg_tpe=b.Er_code and a.user_name=? and  a.ddate=#" & CDate(ComboBox7.Text) & "#  order by a.ddate,a.user_name"
+                    strsql = "select a.user_name as [اسم المستخدم],meseg as [الاجراء],ttime as [الوقت],fname as [اسم الفورم] from flo a,err b where a.msg_tpe=b.Er_code and a.user_name=? and  a.ddate=?  order by a.ddate,a.user_name"
                     uname = Trim(ComboBox8.Text)
                 End If
                 comm = New OleDbCommand(strsql, conn)
                 comm.Parameters.AddWithValue("?", uname)
+                comm.Parameters.AddWithValue("?", CDate(ComboBox7.Text))
                 Dim dtad As OleDbDataAdapter
                 Dim dset As DataSet
                 dset = New DataSet
@@ -265,7 +266,7 @@ err:
                 DataGridView3.DataMember = "flo"
                 conn.Close()
             End If
-        Catch ex As OleDbException
+        Catch ex As Exception
             conn.Close()
             MessageBox.Show(ex.Message)
         End Try
@@ -280,14 +281,15 @@ err:
 
 
                 If ComboBox8.Text = "" Then
-                    strsql = "select a.user_name as [اسم المستخدم],meseg as [الاجراء],ttime as [الوقت],fname as [اسم الفورم] from flo a,err b where a.msg_tpe=b.Er_code and a.user_name=? and  a.ddate=#" & CDate(ComboBox7.Text) & "# order by a.ddate,a.user_name"
+                    strsql = "select a.user_name as [اسم المستخدم],meseg as [الاجراء],ttime as [الوقت],fname as [اسم الفورم] from flo a,err b where a.msg_tpe=b.Er_code and a.user_name=? and  a.ddate=? order by a.ddate,a.user_name"
                     uname = usern
                 Else
-                    strsql = "select a.user_name as [اسم المستخدم],meseg as [الاجراء],ttime as [الوقت],fname as [اسم الفورم] from flo a,err b where a.msg_tpe=b.Er_code and a.user_name=? and  a.ddate=#" & CDate(ComboBox7.Text) & "#  order by a.ddate,a.user_name"
+                    strsql = "select a.user_name as [اسم المستخدم],meseg as [الاجراء],ttime as [الوقت],fname as [اسم الفورم] from flo a,err b where a.msg_tpe=b.Er_code and a.user_name=? and  a.ddate=?  order by a.ddate,a.user_name"
                     uname = Trim(ComboBox8.Text)
                 End If
                 comm = New OleDbCommand(strsql, conn)
                 comm.Parameters.AddWithValue("?", uname)
+                comm.Parameters.AddWithValue("?", CDate(ComboBox7.Text))
                 Dim dtad As OleDbDataAdapter
                 Dim dset As DataSet
                 dset = New DataSet
@@ -299,7 +301,7 @@ err:
                 DataGridView3.DataMember = "flo"
                 conn.Close()
             End If
-        Catch ex As OleDbException
+        Catch ex As Exception
             conn.Close()
             MessageBox.Show(ex.Message)
         End Try
@@ -315,14 +317,15 @@ err:
             Dim strsql As String
             Dim uname As String
             If ComboBox8.Text = "" Then
-                strsql = "select a.user_name as [اسم المستخدم],meseg as [الاجراء],ttime as [الوقت],fname as [اسم الفورم] from flo a,err b where a.msg_tpe=b.Er_code and a.user_name=? and ddate=#" & Now.Date & "#  order by a.ddate,a.user_name"
+                strsql = "select a.user_name as [اسم المستخدم],meseg as [الاجراء],ttime as [الوقت],fname as [اسم الفورم] from flo a,err b where a.msg_tpe=b.Er_code and a.user_name=? and ddate=?  order by a.ddate,a.user_name"
                 uname = usern
             Else
-                strsql = "select a.user_name as [اسم المستخدم],meseg as [الاجراء],ttime as [الوقت],fname as [اسم الفورم] from flo a,err b where a.msg_tpe=b.Er_code and a.user_name=? and ddate=#" & Now.Date & "#  order by a.ddate,a.user_name"
+                strsql = "select a.user_name as [اسم المستخدم],meseg as [الاجراء],ttime as [الوقت],fname as [اسم الفورم] from flo a,err b where a.msg_tpe=b.Er_code and a.user_name=? and ddate=?  order by a.ddate,a.user_name"
                 uname = Trim(ComboBox8.Text)
             End If
             comm = New OleDbCommand(strsql, conn)
             comm.Parameters.AddWithValue("?", uname)
+            comm.Parameters.AddWithValue("?", Now.Date)
             Dim dtad As OleDbDataAdapter
             Dim dset As DataSet
             dset = New DataSet
@@ -347,8 +350,9 @@ err:
                 connect()
                 Dim comm As OleDbCommand
                 Dim strsql As String
-                strsql = "delete * from flo where ddate=#" & Now.Date & "#"
+                strsql = "delete * from flo where ddate=?"
                 comm = New OleDbCommand(strsql, conn)
+                comm.Parameters.AddWithValue("?", Now.Date)
                 comm.ExecuteNonQuery()
 
                 warning("تم حذف  عمليات اليوم بنجاح بتاريخ " & Now.Date, msgtype.warning_, "", False, 6, "فورم المخازن")

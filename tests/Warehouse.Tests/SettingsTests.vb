@@ -140,6 +140,8 @@ Public Class SettingsTests
         Run(Sub()
                 AddUser("gone", "add_sup")
                 Dim p = Open(0)
+                ' Sorted by name, the line picked is still the user deleted.
+                p.DataGridView2.Sort(p.DataGridView2.Columns(0), ComponentModel.ListSortDirection.Descending)
                 Pick(p, "gone")
                 Assert.Equal("حذف", Answer(Sub() p.Button16.PerformClick(), DialogResult.Yes))
                 Assert.Equal(0L, Sql("select count(*) from Users where User_name='gone'"))
@@ -344,6 +346,9 @@ Public Class SettingsTests
                 p.Button23.PerformClick()
                 Assert.Equal(CLng(Sql("select count(*) from flo where user_name='admin' and ddate=@p0", Now.Date.ToString("yyyy-MM-dd 00:00:00"))), LogRows(p))
                 Assert.True(LogRows(p) > 0)
+                ' A date typed that cannot be read is reported in a box, not thrown.
+                p.ComboBox7.Text = "x"
+                Answer(Sub() p.ComboBox8.SelectedIndex = 0)
             End Sub)
     End Sub
 
